@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.Xml
 Imports System.Xml.Serialization
 Imports System.IO
-Imports System.IO.FileMode
 Imports System.Text
 Imports System.Math
 
@@ -388,7 +387,7 @@ Public Class mFrmSK5009
             ''共通ヘッダーへの値の受け渡し
             .CntHP.mcntHP_Init()             ''[CntHP]共通変数初期化
             .CntHP.mcntHP_NAME(0) = gHeaderTitle  ''名称などを設定する
-            .CntHP.mcntHP_NAME(1) = gstrName  ''名称などを設定する
+            .CntHP.mcntHP_NAME(1) = gstrIni名称  ''名称などを設定する
             .CntHP.mcntHP_NAME(2) = gstrVER  ''名称などを設定する
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             ' "####0" prints without leading zeros, and 0 still shows as "0".

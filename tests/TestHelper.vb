@@ -1,0 +1,175 @@
+Imports System.Linq
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helpers: database rows, and a run of the real program (Sub Main's objects, mFrmSK5009, the dialog) on a UI
+''' thread, driven by a script of user actions. Each step returns False while what it waits for (a message box, the
+''' save dialog) is not open yet, and is tried again on the next tick.
+''' </summary>
+Public Module TestHelper
+
+    Public Const C_接続 As String = "Host=localhost;Port=5432;Database=sk5009;Username=sk5009;Password=sk5009"
+    Public gstrメッセージ As New List(Of String)     ''message boxes seen, in order
+
+    Public Sub subSQL(ByVal strSQL As String)
+        Using cnn As New NpgsqlConnection(C_接続)
+            cnn.Open()
+            Using cmd As New NpgsqlCommand(strSQL, cnn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Function fncSQL(ByVal strSQL As String) As Object
+        Using cnn As New NpgsqlConnection(C_接続)
+            cnn.Open()
+            Using cmd As New NpgsqlCommand(strSQL, cnn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Company 1's masters and allocation rows for the tests: two source stores, a fold, a zero line.</summary>
+    Public Sub subテストデータ()
+        subSQL("DELETE FROM tenpo; DELETE FROM bumon; DELETE FROM tanto; DELETE FROM syohn; DELETE FROM sname; DELETE FROM bunpai;" &
+               "INSERT INTO tenpo VALUES (1, 1, '本店'), (1, 2, '駅前店'), (1, 3, '港店');" &
+               "INSERT INTO bumon VALUES (1, 10, 'シャツ'), (1, 20, 'パンツ');" &
+               "INSERT INTO tanto VALUES (1, 1, '山田'), (1, 7, '鈴木');" &
+               "INSERT INTO syohn VALUES (1, 1, 4900000000011, '半袖シャツ', 120, 10), (1, 2, 4900000000028, 'チノパン', 130, 20);" &
+               "INSERT INTO sname VALUES (1, 6, 3, 'Ｍ'), (1, 8, 5, 'ホワイト');" &
+               "INSERT INTO bunpai (kaisya, bflag, sdate, denp, tenpo, hinban, jan, sizeno, colono, outtenpo, kosu) VALUES" &
+               " (1, 1, 20261210, 1001, 1, 'SH-100', 4900000000011, 3, 5, 3, 2)," &
+               " (1, 1, 20261210, 1001, 1, 'SH-100', 4900000000011, 3, 5, 3, 1500)," &
+               " (1, 2, 20261211, 2001, 2, 'PT-200', 4900000000028, 3, 5, 1, 4)," &
+               " (1, 1, 20261212, 1002, 2, 'ZR-000', 4900000000028, 0, 0, 1, 0)")
+    End Sub
+
+    ''' <summary>The folder the program runs from (Application.StartupPath), where INI\ lies.</summary>
+    Public Function fnc実行Path() As String
+        Return Application.StartupPath
+    End Function
+
+    Public Function fnc画面定義File() As String
+        Return Path.Combine(Application.StartupPath, "INI", "SK5009_移動・ﾌｫﾛｰ・配分表印字.xml")
+    End Function
+
+    ''' <summary>
+    ''' Starts the program as Sub Main does and runs the steps once the dialog is shown. Returns when the program
+    ''' has ended (F1, or a close), or fails after 90 seconds.
+    ''' </summary>
+    Public Sub sub起動(ByVal ParamArray steps() As Func(Of Boolean))
+        Dim queue As New Queue(Of Func(Of Boolean))(steps)
+        Dim exError As Exception = Nothing
+        gstrメッセージ.Clear()
+        Dim th As New Thread(
+            Sub()
+                Try
+                    subオブジェクト生成()
+                    Dim tmr As New Windows.Forms.Timer With {.Interval = 150}
+                    Dim blnBusy As Boolean = False
+                    AddHandler tmr.Tick,
+                        Sub()
+                            If queue.Count = 0 OrElse gFrmプリント範囲 Is Nothing Then
+                                Exit Sub
+                            End If
+                            Dim fnc As Func(Of Boolean) = queue.Peek()
+                            If blnBusy And Not fncモーダル有り() Then
+                                Exit Sub
+                            End If
+                            blnBusy = True
+                            queue.Dequeue()
+                            Dim blnDone As Boolean
+                            Try
+                                blnDone = fnc()
+                            Catch ex As Exception
+                                exError = ex
+                                blnDone = True
+                            End Try
+                            If Not blnDone Then
+                                Dim lst As List(Of Func(Of Boolean)) = queue.ToList
+                                queue.Clear()
+                                queue.Enqueue(fnc)
+                                lst.ForEach(Sub(x) queue.Enqueue(x))
+                            End If
+                            blnBusy = False
+                        End Sub
+                    tmr.Start()
+                    Application.Run(New mFrmSK5009)
+                    tmr.Stop()
+                Catch ex As Exception
+                    exError = ex
+                End Try
+            End Sub)
+        th.SetApartmentState(ApartmentState.STA)
+        th.Start()
+        If Not th.Join(90000) Then
+            th.Abort()
+            Throw New TimeoutException("program did not end; steps left: " & queue.Count)
+        End If
+        If exError IsNot Nothing Then
+            Throw New Exception("step failed", exError)
+        End If
+        Assert.Empty(queue)
+    End Sub
+
+    Private Function fncモーダル有り() As Boolean
+        Return Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "MessageBoxForm" OrElse f.GetType.Name = "DialogForm")
+    End Function
+
+    Private Function fncForm(ByVal strType As String) As Form
+        Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = strType AndAlso f.Visible)
+    End Function
+
+    ''' <summary>Runs an action on the dialog (typing, ticking boxes) and goes on.</summary>
+    Public Function 操作(ByVal act As Action(Of Frmプリント範囲)) As Func(Of Boolean)
+        Return Function()
+                   act(gFrmプリント範囲)
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Presses a function key on the dialog: slot 1..12 = F1..F12, 13..24 = Shift+F1..F12.</summary>
+    Public Function キー(ByVal intSlot As Integer) As Func(Of Boolean)
+        Return Function()
+                   Dim k As Keys = Keys.F1 + ((intSlot - 1) Mod 12)
+                   If intSlot > 12 Then
+                       k = k Or Keys.Shift
+                   End If
+                   GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(gFrmプリント範囲, New Object() {New KeyEventArgs(k)})
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Answers the message box that is open with the button of that text (Yes, No, OK).</summary>
+    Public Function 応答(ByVal strButton As String) As Func(Of Boolean)
+        Return Function()
+                   Dim frm As Form = fncForm("MessageBoxForm")
+                   If frm Is Nothing Then
+                       Return False
+                   End If
+                   gstrメッセージ.Add(String.Join("|", frm.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))))
+                   frm.Controls.OfType(Of Button).First(Function(b) b.Text = strButton).PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Types a file name into the save dialog and presses Save, or presses Cancel when strFile is Nothing.</summary>
+    Public Function 保存(ByVal strFile As String) As Func(Of Boolean)
+        Return Function()
+                   Dim frm As Form = fncForm("DialogForm")
+                   If frm Is Nothing Then
+                       Return False
+                   End If
+                   If strFile Is Nothing Then
+                       frm.Controls.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
+                   Else
+                       frm.Controls.OfType(Of ComboBox).Last().Text = strFile
+                       frm.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                   End If
+                   Return True
+               End Function
+    End Function
+
+End Module
