@@ -156,6 +156,16 @@ Public Class Frmプリント範囲
         RaiseEvent Frmプリント範囲_ShownGo()
     End Sub
 
+    ''' <summary>
+    ''' 閉じた後（ShowDialog が戻る直前）、起動フォーム（Enabled = False）を有効にする。Mono では無効な
+    ''' フォームの Close が無視され、F1 終了でも起動フォームが閉じず設定ファイルも書かれないため。
+    ''' </summary>
+    Private Sub Frmプリント範囲_HandleDestroyed(sender As Object, e As EventArgs) Handles Me.HandleDestroyed
+        For Each frm As Form In Application.OpenForms
+            frm.Enabled = True
+        Next
+    End Sub
+
     ''' <summary>項目名称（入力欄の左）</summary>
     Private Sub sub名称_Set(ByVal strName As String, ByVal intX As Integer, ByVal intY As Integer)
         Dim lbl As New Label
@@ -274,6 +284,7 @@ Public Class Frmプリント範囲
     ''' <summary>店舗選択（ボタン）：選択画面を開き、決定なら表示を更新する</summary>
     Public Sub sub店舗選択()
         gFrm店舗選択.ShowDialog(Me)
+        Call subFocus_戻し()
         mlbl店舗.Text = gFrm店舗選択.fnc選択店舗()
     End Sub
 
@@ -295,7 +306,7 @@ Public Class Frmプリント範囲
                     mtxt(i, j).BackColor = IIf(objVal(j) Is Nothing, Color.LightPink, SystemColors.Window)
                     If objVal(j) Is Nothing Then blnERR = True
                 Next
-                If j = 2 AndAlso objVal(0) IsNot Nothing AndAlso objVal(1) IsNot Nothing AndAlso objVal(0) > objVal(1) Then
+                If gudt項目Data(i).mintToTxtFlag = 1 AndAlso objVal(0) IsNot Nothing AndAlso objVal(1) IsNot Nothing AndAlso objVal(0) > objVal(1) Then
                     mtxt(i, 0).BackColor = Color.LightPink
                     mtxt(i, 1).BackColor = Color.LightPink
                     blnERR = True
@@ -354,11 +365,19 @@ Public Class Frmプリント範囲
                 Call sub中止()
             Case C_F担当
                 Dim str As String = Trim(InputBox("担当者コードを入力してください。", "担当者", Format(glngIni担当者, "00000")))
+                Call subFocus_戻し()
                 If str <> "" Then Call fnc担当者変更(str)
             Case Else
                 Call fnc入力チェック()
                 RaiseEvent Frmプリント範囲_Out(intKey)
+                If Me.Visible Then Call subFocus_戻し()
         End Select
+    End Sub
+
+    ''' <summary>選択画面・入力画面のあと、キー入力をこの画面へ戻す（ウィンドウマネージャーがない時も）</summary>
+    Private Sub subFocus_戻し()
+        Me.Activate()
+        If Me.ActiveControl IsNot Nothing Then Me.ActiveControl.Focus()
     End Sub
 
     ''' <summary>中止：全条件を開始時の値に戻し、新しい表示を求める</summary>
@@ -373,7 +392,7 @@ Public Class Frmプリント範囲
 
     ''' <summary>担当者変更：担当者マスタにあれば glngIni担当者とヘッダーへ、なければ断る</summary>
     Public Function fnc担当者変更(ByVal strCd As String) As Boolean
-        If strCd Like "*[!0-9]*" OrElse Len(strCd) > 9 OrElse ModSK5009_Main.gobjTanto.fnc担当者_get(gintIni会社, CLng(strCd)) = False Then
+        If strCd = "" OrElse strCd Like "*[!0-9]*" OrElse Len(strCd) > 9 OrElse ModSK5009_Main.gobjTanto.fnc担当者_get(gintIni会社, CLng(strCd)) = False Then
             CntFP.mcntFPstrMsg = "担当者コード " & strCd & " は登録されていません。"
             CntFP.cntsubFP_Disp(5)
             Return False

@@ -611,15 +611,15 @@ Public Class mFrmSK5009
 
             Catch ex As Exception
                 ' Errors from subXml_to_項目Data end here as well as deserialize errors, so a line
-                ' with too few fields also closes the form. Closing the reader a second time is
-                ' allowed.
+                ' with too few fields also ends the program, as the other start errors do. Closing
+                ' the reader a second time is allowed.
                 With ModSK5009_Main.gobjCommDB
                     If .FncGET_MSG(90, 90) = True Then
                         MsgBox(.mstrMsg_1)
                     End If
                 End With
                 xmlFile.Close()
-                Me.Close()
+                End
                 Exit Sub
             End Try
 

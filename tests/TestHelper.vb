@@ -46,9 +46,8 @@ Public Module TestHelper
                " (1, 1, 20261212, 1002, 2, 'ZR-000', 4900000000028, 0, 0, 1, 0)")
     End Sub
 
-    ''' <summary>The folder the program runs from (Application.StartupPath), where INI\ lies.</summary>
-    Public Function fnc実行Path() As String
-        Return Application.StartupPath
+    Public Function fnc共通設定File() As String
+        Return Path.Combine(Application.StartupPath, "INI", "SK_共通初期設定.xml")
     End Function
 
     Public Function fnc画面定義File() As String
@@ -57,12 +56,15 @@ Public Module TestHelper
 
     ''' <summary>
     ''' Starts the program as Sub Main does and runs the steps once the dialog is shown. Returns when the program
-    ''' has ended (F1, or a close), or fails after 90 seconds.
+    ''' has ended (F1, or a close), or fails after 60 seconds.
     ''' </summary>
     Public Sub sub起動(ByVal ParamArray steps() As Func(Of Boolean))
         Dim queue As New Queue(Of Func(Of Boolean))(steps)
         Dim exError As Exception = Nothing
         gstrメッセージ.Clear()
+        ''the program reads INI\ beside the running exe (here the test host): put the shipped settings there
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "INI"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "SK_共通初期設定.xml"), fnc共通設定File(), True)
         Dim th As New Thread(
             Sub()
                 Try
@@ -71,7 +73,7 @@ Public Module TestHelper
                     Dim blnBusy As Boolean = False
                     AddHandler tmr.Tick,
                         Sub()
-                            If queue.Count = 0 OrElse gFrmプリント範囲 Is Nothing Then
+                            If queue.Count = 0 OrElse Not (fncモーダル有り() OrElse (gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.Visible)) Then
                                 Exit Sub
                             End If
                             Dim fnc As Func(Of Boolean) = queue.Peek()
@@ -104,7 +106,7 @@ Public Module TestHelper
             End Sub)
         th.SetApartmentState(ApartmentState.STA)
         th.Start()
-        If Not th.Join(90000) Then
+        If Not th.Join(60000) Then
             th.Abort()
             Throw New TimeoutException("program did not end; steps left: " & queue.Count)
         End If

@@ -67,7 +67,7 @@ Namespace ActiveReports
                     End Select
                     c.Name = xc.GetAttribute("Name")
                     c.Left = Num(xc, "Left", 0) : c.Top = Num(xc, "Top", 0)
-                    c.Width = Num(xc, "Width", 1) : c.Height = Num(xc, "Height", 0.2F)
+                    c.Width = Num(xc, "Width", 1) : c.Height = Num(xc, "Height", 0.17F)
                     c.Visible = xc.GetAttribute("Visible") <> "False"
                     c.DataField = xc.GetAttribute("DataField")
                     c.Text = xc.GetAttribute("Text")

@@ -29,11 +29,13 @@ Namespace ActiveReports.Document
                 If Not pd.PrinterSettings.IsValid Then Throw New InvalidPrinterException(pd.PrinterSettings)
                 pd.DocumentName = Name
                 pd.PrintController = New StandardPrintController
-                pd.DefaultPageSettings.Landscape = Pages(0).Width > Pages(0).Height
+                ''the paper is given as it lies (wider than high), not as Landscape: Mono's CUPS print then keeps every page whole
+                pd.DefaultPageSettings.PaperSize = New PaperSize("Report", CInt(Pages(0).Width * 100), CInt(Pages(0).Height * 100))
+                pd.DefaultPageSettings.Landscape = False
                 Dim i As Integer = 0
                 AddHandler pd.PrintPage, Sub(s, e)
-                                             e.Graphics.PageUnit = GraphicsUnit.Display
-                                             Pages(i).Draw(e.Graphics, 0, 0, 100)
+                                             e.Graphics.PageUnit = GraphicsUnit.Point
+                                             Pages(i).Draw(e.Graphics, 0, 0, 72)
                                              i += 1
                                              e.HasMorePages = i < Pages.Count
                                          End Sub
@@ -75,14 +77,14 @@ Namespace ActiveReports.Document
 
         ''' <summary>Draws the page with its top left at (ox, oy), in g's page units, perInch of them to the inch.</summary>
         Public Sub Draw(ByVal g As Graphics, ByVal ox As Single, ByVal oy As Single, ByVal perInch As Single)
-            Using pen As New Pen(Color.Black, 0), sf As New StringFormat(StringFormatFlags.NoWrap)
+            Using pen As New Pen(Color.Black, 0), sf As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
                 For Each it In Items
                     Dim r As New RectangleF(ox + it.X * perInch, oy + it.Y * perInch, it.W * perInch, (it.H + 0.1F) * perInch)
                     If it.Text Is Nothing Then
                         g.DrawLine(pen, r.Left, r.Top, r.Right, oy + (it.Y + it.H) * perInch)
                     Else
                         sf.Alignment = If(it.Alignment = "Right", StringAlignment.Far, If(it.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))
-                        Using f As New Font(FontName, it.FontSize, GraphicsUnit.Point)
+                        Using f As New Font(FontName, it.FontSize / 72 * perInch, GraphicsUnit.World)
                             g.DrawString(it.Text, f, Brushes.Black, r, sf)
                         End Using
                     End If
