@@ -11,5 +11,5 @@ CREATE TABLE IF NOT EXISTS syohn (kaisya integer, tenpo integer, cd bigint, nm v
 CREATE TABLE IF NOT EXISTS bunpai (kaisya integer NOT NULL, bflag integer NOT NULL, sdate integer NOT NULL,
     denp integer NOT NULL, tenpo integer NOT NULL, hinban varchar(20) NOT NULL DEFAULT '', jan bigint NOT NULL DEFAULT 0,
     sizeno integer NOT NULL DEFAULT 0, colono integer NOT NULL DEFAULT 0, outtenpo integer NOT NULL DEFAULT 0,
-    kosu numeric(11,2) NOT NULL DEFAULT 0, prdate integer NOT NULL DEFAULT 0, tnmtno integer NOT NULL DEFAULT 0,
+    kosu integer NOT NULL DEFAULT 0, prdate integer NOT NULL DEFAULT 0, tnmtno integer NOT NULL DEFAULT 0,
     pgmid varchar(10) NOT NULL DEFAULT '');

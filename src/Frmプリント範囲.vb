@@ -51,6 +51,7 @@ Public Class Frmプリント範囲
         txtカラーFrom, txtカラーTo, txtサイズFrom, txtサイズTo, txt季節From, txt季節To, txt年月日From, txt年月日To As New NnsTextBox.NnsTextBox
     Public chk1_1, chk1_2, chk1_3, chk1_4 As CheckBox
     Public rbn1_1, rbn1_2 As RadioButton
+    Public rbn2_1, rbn2_2, rbn2_3, rbn2_4, rbn2_5, rbn2_6 As RadioButton
     Public btn店舗 As New Button                 ''店舗選択（項目 店舗 の Flag 10・11）
     Dim mlbl店舗 As New Label
     Dim mtxt(20, 1) As NnsTextBox.NnsTextBox     ''(項目番号, 0:From 1:To)
@@ -105,6 +106,7 @@ Public Class Frmプリント範囲
         Next
         chk1_1 = mchk(1, 1) : chk1_2 = mchk(1, 2) : chk1_3 = mchk(1, 3) : chk1_4 = mchk(1, 4)
         rbn1_1 = mrbn(1, 1) : rbn1_2 = mrbn(1, 2)
+        rbn2_1 = mrbn(2, 1) : rbn2_2 = mrbn(2, 2) : rbn2_3 = mrbn(2, 3) : rbn2_4 = mrbn(2, 4) : rbn2_5 = mrbn(2, 5) : rbn2_6 = mrbn(2, 6)
         btn店舗.Visible = False
         mlbl店舗.Visible = False
         Me.Controls.Add(btn店舗)

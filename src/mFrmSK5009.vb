@@ -1652,6 +1652,7 @@ Public Class mFrmSK5009
             ElseIf gFrmプリント範囲.rbn1_2.Checked = True Then
                 gintRbnFlag1 = 2
             End If
+            gintRbnFlag2 = If(.rbn2_1.Checked, 1, If(.rbn2_2.Checked, 2, If(.rbn2_3.Checked, 3, If(.rbn2_4.Checked, 4, If(.rbn2_5.Checked, 5, If(.rbn2_6.Checked, 6, 0))))))
 
             Select Case (e)
                 Case C_F設定

@@ -58,8 +58,15 @@ Public Module TestHelper
     ''' Starts the program as Sub Main does and runs the steps once the dialog is shown. Returns when the program
     ''' has ended (F1, or a close), or fails after 60 seconds.
     ''' </summary>
-    Public Sub sub起動(ByVal ParamArray steps() As Func(Of Boolean))
-        Dim queue As New Queue(Of Func(Of Boolean))(steps)
+    Public Sub sub起動(ByVal ParamArray steps() As Object)
+        Dim queue As New Queue(Of Func(Of Boolean))
+        For Each obj As Object In steps
+            If TypeOf obj Is Func(Of Boolean)() Then
+                Array.ForEach(CType(obj, Func(Of Boolean)()), Sub(x) queue.Enqueue(x))
+            Else
+                queue.Enqueue(CType(obj, Func(Of Boolean)))
+            End If
+        Next
         Dim exError As Exception = Nothing
         gstrメッセージ.Clear()
         ''the program reads INI\ beside the running exe (here the test host): put the shipped settings there
@@ -70,32 +77,35 @@ Public Module TestHelper
                 Try
                     subオブジェクト生成()
                     Dim tmr As New Windows.Forms.Timer With {.Interval = 150}
-                    Dim blnBusy As Boolean = False
+                    Dim ctl As New Control
+                    ctl.CreateControl()
+                    Dim intRunning As Integer = 0           ''steps begun and not yet returned
                     AddHandler tmr.Tick,
                         Sub()
                             If queue.Count = 0 OrElse Not (fncモーダル有り() OrElse (gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.Visible)) Then
                                 Exit Sub
                             End If
-                            Dim fnc As Func(Of Boolean) = queue.Peek()
-                            If blnBusy And Not fncモーダル有り() Then
+                            If intRunning > 0 And Not fncモーダル有り() Then
                                 Exit Sub
                             End If
-                            blnBusy = True
-                            queue.Dequeue()
-                            Dim blnDone As Boolean
-                            Try
-                                blnDone = fnc()
-                            Catch ex As Exception
-                                exError = ex
-                                blnDone = True
-                            End Try
-                            If Not blnDone Then
-                                Dim lst As List(Of Func(Of Boolean)) = queue.ToList
-                                queue.Clear()
-                                queue.Enqueue(fnc)
-                                lst.ForEach(Sub(x) queue.Enqueue(x))
-                            End If
-                            blnBusy = False
+                            Dim fnc As Func(Of Boolean) = queue.Dequeue()
+                            intRunning += 1
+                            ''posted, so that a step that opens a modal window does not hold the timer
+                            ctl.BeginInvoke(Sub()
+                                                Dim blnDone As Boolean = True
+                                                Try
+                                                    blnDone = fnc()
+                                                Catch ex As Exception
+                                                    exError = ex
+                                                End Try
+                                                If Not blnDone Then
+                                                    Dim lst As List(Of Func(Of Boolean)) = queue.ToList
+                                                    queue.Clear()
+                                                    queue.Enqueue(fnc)
+                                                    lst.ForEach(Sub(x) queue.Enqueue(x))
+                                                End If
+                                                intRunning -= 1
+                                            End Sub)
                         End Sub
                     tmr.Start()
                     Application.Run(New mFrmSK5009)
@@ -108,7 +118,7 @@ Public Module TestHelper
         th.Start()
         If Not th.Join(60000) Then
             th.Abort()
-            Throw New TimeoutException("program did not end; steps left: " & queue.Count)
+            Throw New TimeoutException("program did not end; steps left: " & queue.Count & "; open: " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & " " & f.Text)))
         End If
         If exError IsNot Nothing Then
             Throw New Exception("step failed", exError)
@@ -117,11 +127,15 @@ Public Module TestHelper
     End Sub
 
     Private Function fncモーダル有り() As Boolean
-        Return Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "MessageBoxForm" OrElse f.GetType.Name = "DialogForm")
+        Return Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal AndAlso f.Visible AndAlso Not TypeOf f Is Frmプリント範囲)
     End Function
 
     Private Function fncForm(ByVal strType As String) As Form
         Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = strType AndAlso f.Visible)
+    End Function
+
+    Private Function fncボタン(ByVal frm As Form, ByVal strText As String) As Button
+        Return frm.Controls.OfType(Of Button).First(Function(b) b.Text = strText)
     End Function
 
     ''' <summary>Runs an action on the dialog (typing, ticking boxes) and goes on.</summary>
@@ -144,6 +158,30 @@ Public Module TestHelper
                End Function
     End Function
 
+    ''' <summary>Opens the store choice (its button), ticks the stores at these places of the list and presses 決定.</summary>
+    Public Function 店舗選択(ByVal ParamArray intIdx() As Integer) As Func(Of Boolean)()
+        Return {操作(Sub(f) f.btn店舗.PerformClick()),
+                Function()
+                    Dim frm As Form = fncForm("Frm店舗選択")
+                    If frm Is Nothing OrElse Not fncボタン(frm, "決定").CanSelect Then
+                        Return False
+                    End If
+                    For Each i As Integer In intIdx
+                        frm.Controls.OfType(Of CheckedListBox).First.SetItemChecked(i, True)
+                    Next
+                    fncボタン(frm, "決定").PerformClick()
+                    Return True
+                End Function}
+    End Function
+
+    ''' <summary>Types the date range into the dialog.</summary>
+    Public Function 日付(ByVal strFrom As String, ByVal strTo As String) As Func(Of Boolean)
+        Return 操作(Sub(f)
+                      f.txt日付From.Text = strFrom
+                      f.txt日付To.Text = strTo
+                  End Sub)
+    End Function
+
     ''' <summary>Answers the message box that is open with the button of that text (Yes, No, OK).</summary>
     Public Function 応答(ByVal strButton As String) As Func(Of Boolean)
         Return Function()
@@ -152,23 +190,27 @@ Public Module TestHelper
                        Return False
                    End If
                    gstrメッセージ.Add(String.Join("|", frm.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(frm)))))
-                   frm.Controls.OfType(Of Button).First(Function(b) b.Text = strButton).PerformClick()
+                   If Not fncボタン(frm, strButton).CanSelect Then
+                       Return False
+                   End If
+                   fncボタン(frm, strButton).PerformClick()
                    Return True
                End Function
     End Function
 
-    ''' <summary>Types a file name into the save dialog and presses Save, or presses Cancel when strFile is Nothing.</summary>
+    ''' <summary>Types a file name into the save dialog and presses Return (xdotool, as a user types), or presses Cancel when strFile is Nothing.</summary>
     Public Function 保存(ByVal strFile As String) As Func(Of Boolean)
         Return Function()
                    Dim frm As Form = fncForm("DialogForm")
-                   If frm Is Nothing Then
+                   If frm Is Nothing OrElse Not fncボタン(frm, "Save").CanSelect Then
                        Return False
                    End If
                    If strFile Is Nothing Then
-                       frm.Controls.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
+                       fncボタン(frm, "Cancel").PerformClick()
                    Else
-                       frm.Controls.OfType(Of ComboBox).Last().Text = strFile
-                       frm.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                       Thread.Sleep(300)
+                       Process.Start("xdotool", "type --delay 20 " & strFile).WaitForExit()
+                       Process.Start("xdotool", "key Return").WaitForExit()
                    End If
                    Return True
                End Function
