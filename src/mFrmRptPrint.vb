@@ -17,8 +17,6 @@ Public Class mFrmRptPrint
     Public mRpt As RptSK5009_Out
     ''' <summary>Shows the pages (type 1).</summary>
     Public mViewer As DataDynamics.ActiveReports.Viewer.Viewer
-    ''' <summary>The text of every page of the last run, pages separated by vbFormFeed (for checks).</summary>
-    Public mstrDocumentText As String = ""
     ''' <summary>True once the report ran and was shown, printed or written without error.</summary>
     Public mblnOK As Boolean
 
@@ -59,7 +57,6 @@ Public Class mFrmRptPrint
 
             mRpt = New RptSK5009_Out
             mRpt.Run()
-            mstrDocumentText = mRpt.Document.Text
 
             Select Case gintPrintType
                 Case 1
