@@ -7,11 +7,7 @@ Namespace clsTENPO
 
         ''' <summary>店舗名称（ない時は空）</summary>
         Public Function fnc店舗名称_get(ByVal intKaisya As Integer, ByVal intCd As Integer) As String
-            Dim obj As Object = fncSQL_Scalar("SELECT nm FROM tenpo WHERE kaisya = @p0 AND cd = @p1", intKaisya, intCd)
-            If obj Is Nothing Then
-                Return ""
-            End If
-            Return obj.ToString
+            Return If(fncSQL_Scalar("SELECT nm FROM tenpo WHERE kaisya = @p0 AND cd = @p1", intKaisya, intCd), "").ToString
         End Function
 
         ''' <summary>会社の店舗一覧（CD, NM　店舗順）</summary>
@@ -29,11 +25,7 @@ Namespace clsBUMON
 
         ''' <summary>部門名称（ない時は空）</summary>
         Public Function fnc部門名称_get(ByVal intKaisya As Integer, ByVal intCd As Integer) As String
-            Dim obj As Object = fncSQL_Scalar("SELECT nm FROM bumon WHERE kaisya = @p0 AND cd = @p1", intKaisya, intCd)
-            If obj Is Nothing Then
-                Return ""
-            End If
-            Return obj.ToString
+            Return If(fncSQL_Scalar("SELECT nm FROM bumon WHERE kaisya = @p0 AND cd = @p1", intKaisya, intCd), "").ToString
         End Function
     End Class
 End Namespace

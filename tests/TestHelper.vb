@@ -44,6 +44,16 @@ Public Module TestHelper
                " (1, 1, 20261212, 1002, 2, 'ZR-000', 4900000000028, 0, 0, 1, 0)")
     End Sub
 
+    ''' <summary>Runs a command (xdotool, pdftotext) and returns what it printed.</summary>
+    Public Function fncコマンド(ByVal strFile As String, ByVal strArgs As String) As String
+        Dim psi As New ProcessStartInfo(strFile, strArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using prc As Process = Process.Start(psi)
+            Dim str As String = prc.StandardOutput.ReadToEnd()
+            prc.WaitForExit()
+            Return str.Trim()
+        End Using
+    End Function
+
     Public Function fnc共通設定File() As String
         Return Path.Combine(Application.StartupPath, "INI", "SK_共通初期設定.xml")
     End Function

@@ -16,13 +16,6 @@ Public Class 帳票Tests
                End Function
     End Function
 
-    Private Function fncPdfText(ByVal strFile As String) As String
-        Dim psi As New ProcessStartInfo("pdftotext", "-layout """ & strFile & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using prc As Process = Process.Start(psi)
-            Return prc.StandardOutput.ReadToEnd()
-        End Using
-    End Function
-
     Private Sub sub明細確認(ByVal strText As String)
         Assert.Matches("発注配分ﾘｽﾄ[\s\S]*店舗\s+1\s+本店[\s\S]*120\s+SH-100\s+シャツ\s+半袖シャツ\s+ホワイト\s+Ｍ\s+1,502\s+港店", strText)
         Assert.Matches("仕入配分ﾘｽﾄ[\s\S]*店舗\s+2\s+駅前店[\s\S]*130\s+PT-200\s+パンツ\s+チノパン\s+ホワイト\s+Ｍ\s+4\s+本店", strText)
@@ -67,7 +60,7 @@ Public Class 帳票Tests
         Next
         Assert.NotNull(strJob)
         Threading.Thread.Sleep(1000)
-        sub明細確認(fncPdfText(strJob))
+        sub明細確認(fncコマンド("pdftotext", "-layout """ & strJob & """ -"))
     End Sub
 
     <Fact>
@@ -77,7 +70,7 @@ Public Class 帳票Tests
         Dim strMsg As String = ""
         sub起動(店舗選択(0, 1, 2), 日付("2026/12/01", "2026/12/31"), キー(7), 保存(mstrPDF), 応答("No"),
                キー(7), 保存(Nothing), 操作(Sub(f) strMsg = f.CntFP.mcntFPstrMsg), キー(1))
-        sub明細確認(fncPdfText(mstrPDF))
+        sub明細確認(fncコマンド("pdftotext", "-layout " & mstrPDF & " -"))
         Assert.Equal("ＰＤＦ出力を中止しました。", strMsg)
         File.Delete(mstrPDF)
     End Sub

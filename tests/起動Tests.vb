@@ -45,14 +45,14 @@ Public Class 起動Tests
             Try
                 Dim strWindow As String = ""
                 For i As Integer = 1 To 60
-                    strWindow = fncXdotool("search --name ^SK5009$")
+                    strWindow = fncコマンド("xdotool", "search --name ^SK5009$")
                     If strWindow <> "" Then Exit For
                     Threading.Thread.Sleep(500)
                 Next
                 Assert.NotEqual("", strWindow)                                ''the message box, no dialog
-                Assert.Equal("", fncXdotool("search --name 移動"))
+                Assert.Equal("", fncコマンド("xdotool", "search --name 移動"))
                 Assert.False(prc.HasExited)
-                fncXdotool("key --window " & strWindow.Split(CChar(vbLf))(0) & " Return")
+                fncコマンド("xdotool", "key --window " & strWindow.Split(CChar(vbLf))(0) & " Return")
                 Assert.True(prc.WaitForExit(20000))
             Finally
                 If Not prc.HasExited Then prc.Kill()
@@ -60,15 +60,6 @@ Public Class 起動Tests
             End Try
         End Using
     End Sub
-
-    Private Function fncXdotool(ByVal strArgs As String) As String
-        Dim psi As New ProcessStartInfo("xdotool", strArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using prc As Process = Process.Start(psi)
-            Dim str As String = prc.StandardOutput.ReadToEnd()
-            prc.WaitForExit()
-            Return str.Trim()
-        End Using
-    End Function
 
     <Fact>
     Public Sub メッセージと名称と商品を読む()
