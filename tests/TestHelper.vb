@@ -10,6 +10,7 @@ Public Module TestHelper
 
     Public Const C_接続 As String = "Host=localhost;Port=5432;Database=sk5009;Username=sk5009;Password=sk5009"
     Public gstrメッセージ As New List(Of String)     ''message boxes seen, in order
+    Public gstr設定置換 As String()                   ''(from, to) in the shipped settings, for the next start only
 
     Public Sub subSQL(ByVal strSQL As String)
         Using cnn As New NpgsqlConnection(C_接続)
@@ -80,6 +81,11 @@ Public Module TestHelper
         ''the program reads INI\ beside the running exe (here the test host): put the shipped settings there
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "INI"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "SK_共通初期設定.xml"), fnc共通設定File(), True)
+        If gstr設定置換 IsNot Nothing Then
+            Dim sjis As Encoding = Encoding.GetEncoding("Shift_JIS")
+            File.WriteAllText(fnc共通設定File(), File.ReadAllText(fnc共通設定File(), sjis).Replace(gstr設定置換(0), gstr設定置換(1)), sjis)
+            gstr設定置換 = Nothing
+        End If
         Dim th As New Thread(
             Sub()
                 Try

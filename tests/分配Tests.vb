@@ -18,6 +18,7 @@ Public Class 分配Tests
                       "発注,1,本店,120,SH-100,シャツ,半袖シャツ,ホワイト,Ｍ,1502,港店,",
                       "仕入,2,駅前店,130,PT-200,パンツ,チノパン,ホワイト,Ｍ,4,本店,"},
                      File.ReadAllLines(mstrCSV, Shift_JIS))
+        Assert.Contains("<XmlCSV_WRITE_PATHLast>" & Path.GetDirectoryName(mstrCSV) & "</XmlCSV_WRITE_PATHLast>", File.ReadAllText(fnc共通設定File(), Shift_JIS))
     End Sub
 
     <Fact>

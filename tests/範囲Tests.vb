@@ -34,6 +34,15 @@ Public Class 範囲Tests
     End Sub
 
     <Fact>
+    Public Sub 処理店舗が全店でなければ自店舗だけを選ぶ()
+        subテストデータ()
+        gstr設定置換 = {"<Xml処理店舗>99999<", "<Xml処理店舗>0<"}
+        Dim strStore As String = ""
+        sub起動(操作(Sub(f) strStore = String.Join(",", f.gFrm店舗選択.mudtTENPO_SET.Select(Function(t) t.intCd & ":" & t.blnTSEL))), キー(1))
+        Assert.Equal("1:True", strStore)
+    End Sub
+
+    <Fact>
     Public Sub 中止で開始時の値に戻る()
         subテストデータ()
         Dim lst As New List(Of Object)
