@@ -1,6 +1,5 @@
 ' A plain stand-in for the commercial DataDynamics.ActiveReports engine, written from its callers
 ' (SK5009's RptSK5009_Out and mFrmRptPrint) only: the laid-out document, its pages and printing.
-Imports System.Drawing.Printing
 
 Namespace ActiveReports.Document
 
