@@ -68,12 +68,12 @@ Public Module TestHelper
     ''' has ended (F1, or a close), or fails after 60 seconds.
     ''' </summary>
     Public Sub sub起動(ByVal ParamArray steps() As Object)
-        Dim queue As New Queue(Of Func(Of Boolean))
+        Dim queue As New List(Of Func(Of Boolean))
         For Each obj As Object In steps
             If TypeOf obj Is Func(Of Boolean)() Then
-                Array.ForEach(CType(obj, Func(Of Boolean)()), Sub(x) queue.Enqueue(x))
+                queue.AddRange(CType(obj, Func(Of Boolean)()))
             Else
-                queue.Enqueue(CType(obj, Func(Of Boolean)))
+                queue.Add(CType(obj, Func(Of Boolean)))
             End If
         Next
         Dim exError As Exception = Nothing
@@ -102,7 +102,8 @@ Public Module TestHelper
                             If intRunning > 0 And Not fncモーダル有り() Then
                                 Exit Sub
                             End If
-                            Dim fnc As Func(Of Boolean) = queue.Dequeue()
+                            Dim fnc As Func(Of Boolean) = queue(0)
+                            queue.RemoveAt(0)
                             intRunning += 1
                             ''posted, so that a step that opens a modal window does not hold the timer
                             ctl.BeginInvoke(Sub()
@@ -113,10 +114,7 @@ Public Module TestHelper
                                                     exError = ex
                                                 End Try
                                                 If Not blnDone Then
-                                                    Dim lst As List(Of Func(Of Boolean)) = queue.ToList
-                                                    queue.Clear()
-                                                    queue.Enqueue(fnc)
-                                                    lst.ForEach(Sub(x) queue.Enqueue(x))
+                                                    queue.Insert(0, fnc)
                                                 End If
                                                 intRunning -= 1
                                             End Sub)

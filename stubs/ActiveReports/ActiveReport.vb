@@ -47,7 +47,6 @@ Namespace ActiveReports
                     Case "ReportFooter" : s = New ReportFooter
                     Case Else : Throw New FormatException("unknown section " & xs.Name)
                 End Select
-                s.Report = Me
                 s.Name = xs.GetAttribute("Name")
                 s.Height = Num(xs, "Height", 0)
                 s.Visible = xs.GetAttribute("Visible") <> "False"
@@ -258,7 +257,6 @@ Namespace ActiveReports
         Public Property NewPageBefore As Boolean
         Public Property RepeatOnPage As Boolean
         Public ReadOnly Property Controls As New List(Of ARControl)
-        Friend Report As ActiveReport
         Friend ReadOnly PendingBookmarks As New List(Of String)
         Friend Sub OnFormat()
             RaiseEvent Format(Me, EventArgs.Empty)
