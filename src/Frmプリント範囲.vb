@@ -161,8 +161,11 @@ Public Class Frmプリント範囲
     ''' <summary>
     ''' 閉じた後（ShowDialog が戻る直前）、起動フォーム（Enabled = False）を有効にする。Mono では無効な
     ''' フォームの Close が無視され、F1 終了でも起動フォームが閉じず設定ファイルも書かれないため。
+    ''' 以後レイアウトもしない：この画面が Owner のメッセージ画面が終了時にファイナライズされると、Owner を
+    ''' 外してこの画面をレイアウトし、解放済みのフォントで落ちる（終了コード 255）ため。
     ''' </summary>
     Private Sub Frmプリント範囲_HandleDestroyed(sender As Object, e As EventArgs) Handles Me.HandleDestroyed
+        Me.SuspendLayout()
         For Each frm As Form In Application.OpenForms
             frm.Enabled = True
         Next

@@ -1652,7 +1652,20 @@ Public Class mFrmSK5009
             ElseIf gFrmプリント範囲.rbn1_2.Checked = True Then
                 gintRbnFlag1 = 2
             End If
-            gintRbnFlag2 = If(.rbn2_1.Checked, 1, If(.rbn2_2.Checked, 2, If(.rbn2_3.Checked, 3, If(.rbn2_4.Checked, 4, If(.rbn2_5.Checked, 5, If(.rbn2_6.Checked, 6, 0))))))
+            gintRbnFlag2 = 0
+            If gFrmプリント範囲.rbn2_1.Checked = True Then
+                gintRbnFlag2 = 1
+            ElseIf gFrmプリント範囲.rbn2_2.Checked = True Then
+                gintRbnFlag2 = 2
+            ElseIf gFrmプリント範囲.rbn2_3.Checked = True Then
+                gintRbnFlag2 = 3
+            ElseIf gFrmプリント範囲.rbn2_4.Checked = True Then
+                gintRbnFlag2 = 4
+            ElseIf gFrmプリント範囲.rbn2_5.Checked = True Then
+                gintRbnFlag2 = 5
+            ElseIf gFrmプリント範囲.rbn2_6.Checked = True Then
+                gintRbnFlag2 = 6
+            End If
 
             Select Case (e)
                 Case C_F設定

@@ -34,6 +34,23 @@ Public Class 範囲Tests
     End Sub
 
     <Fact>
+    Public Sub 終了後は上に開いた画面が外れても範囲画面をレイアウトしない()
+        subテストデータ()
+        Dim frm As Frmプリント範囲 = Nothing
+        sub起動(店舗選択(0), 操作(Sub(f) frm = f), キー(6), 応答("No"), キー(1))
+        ''the confirmation box is owned by the dialog; at exit its finalizer clears its Owner, which laid the dialog
+        ''out on the finalizer thread with its fonts already freed (exit code 255)
+        Dim intLayout As Integer = 0
+        AddHandler frm.Layout, Sub() intLayout += 1
+        Assert.NotEmpty(frm.OwnedForms)
+        For Each frmOwned As Form In frm.OwnedForms
+            frmOwned.Owner = Nothing
+        Next
+        Assert.Empty(frm.OwnedForms)
+        Assert.Equal(0, intLayout)
+    End Sub
+
+    <Fact>
     Public Sub 処理店舗が全店でなければ自店舗だけを選ぶ()
         subテストデータ()
         gstr設定置換 = {"<Xml処理店舗>99999<", "<Xml処理店舗>0<"}
