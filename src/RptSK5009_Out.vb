@@ -410,6 +410,7 @@ Public Class RptSK5009_Out
 
         ' Counters and flags reset on each data initialization.
         i = 0
+        mintI = 0
         mintPage = 0 : mintGyo = 0
         mbln1LinePrint = True
 

@@ -1698,6 +1698,7 @@ Public Class mFrmSK5009
                             ' 表示, 2 for F6 即印字, 3 for F7 ＰＤＦ.
                             gintPrintType = 1
                             frmRptPrint.ShowDialog()
+                            frmRptPrint.Dispose()
                             frmRptPrint = Nothing
                             Call sub更新処理()
                         End If
@@ -1708,6 +1709,7 @@ Public Class mFrmSK5009
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 2
                             frmRptPrint.ShowDialog()
+                            frmRptPrint.Dispose()
                             frmRptPrint = Nothing
                             Call sub更新処理()
                         End If
@@ -1728,6 +1730,7 @@ Public Class mFrmSK5009
                             If intI = 0 Then
                                 gintPrintType = 3
                                 frmRptPrint.ShowDialog()
+                                frmRptPrint.Dispose()
                                 frmRptPrint = Nothing
                                 Call sub更新処理()
                             End If
@@ -1824,8 +1827,8 @@ Public Class mFrmSK5009
     ''分配金額の更新　
     ''************************************************************************************************
     Private Function fnc分配更新処理() As Boolean
-        ' Asks for confirmation, then marks every line in gdtbMain as printed through clsBUNPAI.
-        ' When gdtbMain has no rows, the loop does nothing and the result stays True.
+        ' Asks for confirmation, then marks every fetched source row of gdtbWork as printed through
+        ' clsBUNPAI. When gdtbWork has no rows, the loop does nothing and the result stays True.
         Dim dblRet As Integer               ''ＣＳＶ処理　戻り値
         Dim intII As Integer
         Dim i As Integer
@@ -1885,10 +1888,10 @@ Public Class mFrmSK5009
             .mobjcommDB = gobjCommDB                                                ''共通クラス
             .mudtBUNPAI = ModSK5009_Main.gobjBunpai.mudtBUNPAI
             .mintBUNPAI_Max = 1
-            ' Each main line triggers one fnc分配_変更 call, keyed by BFLAG, SDATE and DENP. The SDATE
-            ' and DENP used are the ones kept from the first source row of that line.
-            For intII = 0 To gdtbMain.Rows.Count - 1
-                dROW = gdtbMain.Rows(intII)
+            ' Each fetched source row triggers one fnc分配_変更 call, keyed by its BFLAG, SDATE and
+            ' DENP, so every slip folded into a main line is marked.
+            For intII = 0 To gdtbWork.Rows.Count - 1
+                dROW = gdtbWork.Rows(intII)
 
                 ''****************************************************
                 ''分配処理
@@ -2103,7 +2106,7 @@ error_ROLLBACK:                                     ''add 20130402
 
                 If bool = True Then
                     Call subdtbData_To_dtbMain_Syori()
-                    ' The count is taken here, before subﾃﾞｰﾀ抽出処理 drops the zero lines.
+                    ' The count is taken again once subﾃﾞｰﾀ抽出処理 has dropped the zero lines.
                     mdecRec_Cnt = gdtbMain.Rows.Count
                 Else
                     mdecRec_Cnt = 0
@@ -2120,6 +2123,7 @@ error_ROLLBACK:                                     ''add 20130402
             ' Filtering runs before sorting, so only lines with a positive total are copied into
             ' the sorted table.
             Call subﾃﾞｰﾀ抽出処理()
+            mdecRec_Cnt = gdtbMain.Rows.Count
 
             ''************************************************************
             ''ソートをかける

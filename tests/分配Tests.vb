@@ -24,6 +24,8 @@ Public Class 分配Tests
     <Fact>
     Public Sub はいで印字済みになり印字無しでは出ず印字済みで出る()
         subテストデータ()
+        subSQL("INSERT INTO bunpai (kaisya, bflag, sdate, denp, tenpo, hinban, jan, sizeno, colono, outtenpo, kosu) VALUES" &
+               " (1, 1, 20261211, 1003, 1, 'SH-100', 4900000000011, 3, 5, 3, 1)")   ''another slip, folded into the same line
         Dim strMsg As New List(Of String)
         Dim 足跡 As Func(Of Boolean) = 操作(Sub(f) strMsg.Add(f.CntFP.mcntFPstrMsg))
         File.Delete(mstrCSV)
@@ -34,7 +36,7 @@ Public Class 分配Tests
         Assert.Contains("該当するデータがありません。", gstrメッセージ(1))
         Assert.Equal(3, File.ReadAllLines(mstrCSV.Replace(".csv", "2.csv"), Shift_JIS).Length)
         Assert.Equal("分配データ：処理を行いませんでした。", strMsg(1))
-        Assert.Equal(2, fnc件数("prdate = " & Format(Now, "yyyyMMdd") & " AND tnmtno = 1 AND pgmid = 'SK5009'"))
+        Assert.Equal(3, fnc件数("prdate = " & Format(Now, "yyyyMMdd") & " AND tnmtno = 1 AND pgmid = 'SK5009'"))
         Assert.Equal(2, fnc件数("prdate = 0 AND tenpo = 2"))            ''store 2 was not chosen
         File.Delete(mstrCSV.Replace(".csv", "2.csv"))
     End Sub
