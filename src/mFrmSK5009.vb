@@ -462,7 +462,7 @@ Public Class mFrmSK5009
             .CntFP.mcntFPcolFColor(C_F設定) = System.Drawing.Color.Black         ''Fキー文字色(cFore=前景色)
 
             ' Copies the enable flags for keys 1 to 24 from the footer. Slot 0 is not copied.
-            For i = 1 To C_クラスT
+            For i = 1 To 24
                 .Fkey(i) = .CntFP.mcntFPintF_FUNC(i)
             Next
 
@@ -519,7 +519,7 @@ Public Class mFrmSK5009
     End Sub
 
     ''************************************************************************************************
-    ''  Func.N :  コマンド処理
+    ''  コマンド処理
     ''************************************************************************************************
     Private Sub subCommand_処理()
 
@@ -831,17 +831,15 @@ Public Class mFrmSK5009
     End Sub
 
     ''***************************************************************************************
-    ''  Sub.A :
+    ''  帳票ヘッダー定義 変換処理
     ''***************************************************************************************
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
-        ' Fills one report-header row from a comma-split definition line. The intI values 1 to 4
+        ' Fills one report-header row from a comma-split definition line. Values 1 to 4 of i
         ' correspond to header lines A to D.
-        Dim i As Integer
         ''************************************************************************************************
         ''  ｘｍｌデータ　項目定義域
         ''************************************************************************************************
-        i = intI
         ' C_基本 + n is simply field n. Field 0 is the Dummy column. The line must have at least 31
         ' fields, indexes 0 to 30.
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm1 = strData(C_基本 + 1)     ''品番種類
@@ -864,33 +862,29 @@ Public Class mFrmSK5009
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm18 = strData(18)       ''代表品番
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm19 = strData(19)     ''品番1
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm20 = strData(20)             ''品番2
-        ' From index 21 on, the C_…F and C_…T constants are used only as the plain numbers 21 to
-        ' 30. They carry no meaning of their own here.
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm21 = strData(C_担当者F)       ''品番3
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm22 = strData(C_担当者T)     ''品番4
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm23 = strData(C_クラスF)             ''品番5
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm24 = strData(C_クラスT)         ''品単類
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm25 = strData(C_委託F)          ''品番1
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm26 = strData(C_委託T)       ''品番2
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm27 = strData(C_レポートF)     ''品番3
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm28 = strData(C_レポートT)         ''品番4
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm29 = strData(C_レジF)             ''品番5
-        gudt帳票ヘッダー項目Data(i).mstrHeaderNm30 = strData(C_レジT)          ''品番1
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm21 = strData(21)       ''品番3
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm22 = strData(22)     ''品番4
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm23 = strData(23)             ''品番5
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm24 = strData(24)         ''品単類
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm25 = strData(25)          ''品番1
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm26 = strData(26)       ''品番2
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm27 = strData(27)     ''品番3
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm28 = strData(28)         ''品番4
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm29 = strData(29)             ''品番5
+        gudt帳票ヘッダー項目Data(i).mstrHeaderNm30 = strData(30)          ''品番1
 
     End Sub
 
 
     ''***************************************************************************************
-    ''  Sub.A : チェックボックス定義 変換処理                                         
+    ''  チェックボックス定義 変換処理
     ''***************************************************************************************
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         ' Fills one check-box group from a comma-split line. At least 31 fields are needed.
-        Dim i As Integer
         ''************************************************************************************************
         ''  ｘｍｌデータ　項目定義域
         ''************************************************************************************************
-        i = intI
         ' Layout: Flag, group name, X, Y, width, height, then six blocks of (show flag, X, Y,
         ' label). The 1/0 strings convert to Boolean and strings such as "062" convert to 62.
         gudtチェックボックス項目Data(i).mintFlag = strData(C_基本 + 1)     ''Flag
@@ -913,32 +907,28 @@ Public Class mFrmSK5009
         gudtチェックボックス項目Data(i).mstrchkNm3 = strData(18)             ''chkNm3
         gudtチェックボックス項目Data(i).mblnchkNm4Flag = strData(19)             ''Size.Height
         gudtチェックボックス項目Data(i).mintchkNm4_X = strData(20)       ''chkNm4_X
-        ' The constants from here on stand only for the indexes 21 to 30, which complete blocks 4
-        ' to 6.
-        gudtチェックボックス項目Data(i).mintchkNm4_Y = strData(C_担当者F)     ''chkNm4_Y
-        gudtチェックボックス項目Data(i).mstrchkNm4 = strData(C_担当者T)             ''chkNm4
-        gudtチェックボックス項目Data(i).mblnchkNm5Flag = strData(C_クラスF)             ''Size.Height
-        gudtチェックボックス項目Data(i).mintchkNm5_X = strData(C_クラスT)       ''chkNm5_X
-        gudtチェックボックス項目Data(i).mintchkNm5_Y = strData(C_委託F)     ''chkNm5_Y
-        gudtチェックボックス項目Data(i).mstrchkNm5 = strData(C_委託T)             ''chkNm5
-        gudtチェックボックス項目Data(i).mblnchkNm6Flag = strData(C_レポートF)             ''Size.Height
-        gudtチェックボックス項目Data(i).mintchkNm6_X = strData(C_レポートT)       ''chkNm6_X
-        gudtチェックボックス項目Data(i).mintchkNm6_Y = strData(C_レジF)     ''chkNm6_Y
-        gudtチェックボックス項目Data(i).mstrchkNm6 = strData(C_レジT)             ''chkNm6
+        gudtチェックボックス項目Data(i).mintchkNm4_Y = strData(21)     ''chkNm4_Y
+        gudtチェックボックス項目Data(i).mstrchkNm4 = strData(22)             ''chkNm4
+        gudtチェックボックス項目Data(i).mblnchkNm5Flag = strData(23)             ''Size.Height
+        gudtチェックボックス項目Data(i).mintchkNm5_X = strData(24)       ''chkNm5_X
+        gudtチェックボックス項目Data(i).mintchkNm5_Y = strData(25)     ''chkNm5_Y
+        gudtチェックボックス項目Data(i).mstrchkNm5 = strData(26)             ''chkNm5
+        gudtチェックボックス項目Data(i).mblnchkNm6Flag = strData(27)             ''Size.Height
+        gudtチェックボックス項目Data(i).mintchkNm6_X = strData(28)       ''chkNm6_X
+        gudtチェックボックス項目Data(i).mintchkNm6_Y = strData(29)     ''chkNm6_Y
+        gudtチェックボックス項目Data(i).mstrchkNm6 = strData(30)             ''chkNm6
 
     End Sub
 
     ''***************************************************************************************
-    ''  Sub.A : ラジオボックス定義 変換処理                                          
+    ''  ラジオボックス定義 変換処理
     ''***************************************************************************************
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         ' Fills one radio group using the same 31-field layout as the check-box groups.
-        Dim i As Integer
         ''************************************************************************************************
         ''  ｘｍｌデータ　項目定義域
         ''************************************************************************************************
-        i = intI
         gudtラジオボックス項目Data(i).mintFlag = strData(C_基本 + 1)     ''Flag
         gudtラジオボックス項目Data(i).mstrGbxNm = strData(C_基本 + 2)    ''MenuName
         gudtラジオボックス項目Data(i).mintLocationX = strData(C_基本 + 3)    ''LocationX
@@ -959,16 +949,16 @@ Public Class mFrmSK5009
         gudtラジオボックス項目Data(i).mstrchkNm3 = strData(18)             ''chkNm3
         gudtラジオボックス項目Data(i).mblnchkNm4Flag = strData(19)             ''Size.Height
         gudtラジオボックス項目Data(i).mintchkNm4_X = strData(20)       ''chkNm4_X
-        gudtラジオボックス項目Data(i).mintchkNm4_Y = strData(C_担当者F)     ''chkNm4_Y
-        gudtラジオボックス項目Data(i).mstrchkNm4 = strData(C_担当者T)             ''chkNm4
-        gudtラジオボックス項目Data(i).mblnchkNm5Flag = strData(C_クラスF)             ''Size.Height
-        gudtラジオボックス項目Data(i).mintchkNm5_X = strData(C_クラスT)       ''chkNm5_X
-        gudtラジオボックス項目Data(i).mintchkNm5_Y = strData(C_委託F)     ''chkNm5_Y
-        gudtラジオボックス項目Data(i).mstrchkNm5 = strData(C_委託T)             ''chkNm5
-        gudtラジオボックス項目Data(i).mblnchkNm6Flag = strData(C_レポートF)             ''Size.Height
-        gudtラジオボックス項目Data(i).mintchkNm6_X = strData(C_レポートT)       ''chkNm6_X
-        gudtラジオボックス項目Data(i).mintchkNm6_Y = strData(C_レジF)     ''chkNm6_Y
-        gudtラジオボックス項目Data(i).mstrchkNm6 = strData(C_レジT)             ''chkNm6
+        gudtラジオボックス項目Data(i).mintchkNm4_Y = strData(21)     ''chkNm4_Y
+        gudtラジオボックス項目Data(i).mstrchkNm4 = strData(22)             ''chkNm4
+        gudtラジオボックス項目Data(i).mblnchkNm5Flag = strData(23)             ''Size.Height
+        gudtラジオボックス項目Data(i).mintchkNm5_X = strData(24)       ''chkNm5_X
+        gudtラジオボックス項目Data(i).mintchkNm5_Y = strData(25)     ''chkNm5_Y
+        gudtラジオボックス項目Data(i).mstrchkNm5 = strData(26)             ''chkNm5
+        gudtラジオボックス項目Data(i).mblnchkNm6Flag = strData(27)             ''Size.Height
+        gudtラジオボックス項目Data(i).mintchkNm6_X = strData(28)       ''chkNm6_X
+        gudtラジオボックス項目Data(i).mintchkNm6_Y = strData(29)     ''chkNm6_Y
+        gudtラジオボックス項目Data(i).mstrchkNm6 = strData(30)             ''chkNm6
 
     End Sub
 
@@ -976,13 +966,11 @@ Public Class mFrmSK5009
     ''' Converts one comma-split item line into gudt項目Data(intI). A line with fewer than 19 fields
     ''' throws IndexOutOfRangeException at the first missing index.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
-        Dim i As Integer
         ''************************************************************************************************
         ''  ｘｍｌデータ　各項目定義
         ''************************************************************************************************
-        i = intI
         gudt項目Data(i).mstrName = strData(C_基本 + 1)     ''Name
         ' Field 0 is the Dummy column and is never read. Each field n here must line up with
         ' column n of the Xml名称 header line.
@@ -1006,7 +994,7 @@ Public Class mFrmSK5009
         End If
         ' Only 品番 keeps InitFrom and InitTo as trimmed strings. The default definition gives it a
         ' blank From and a letter To, which would not convert to Long.
-        If intI = C_品番 Then
+        If i = C_品番 Then
             gudt項目Data(i).mstrInitFrom = strData(C_基本 + 13).Trim   ''Init.From
             gudt項目Data(i).mstrInitTo = strData(C_基本 + 14).Trim    ''Init.To
         Else
@@ -1191,8 +1179,7 @@ Public Class mFrmSK5009
         ''  共通フッダーへメッセージの表示
         ''************************************************************************************************
         With ModSK5009_Main.gobjCommDB
-            ' In this method the C_ constants are used only as message numbers.
-            If .FncGET_MSG(C_委託T, C_委託T) = True Then
+            If .FncGET_MSG(26, 26) = True Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
         End With
@@ -1238,7 +1225,7 @@ Public Class mFrmSK5009
                 Exit Sub
             End If
             With gobjCommDB
-                If .FncGET_MSG(C_レポートF, C_レポートF) = True Then
+                If .FncGET_MSG(27, 27) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
 
@@ -1253,7 +1240,7 @@ Public Class mFrmSK5009
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With gobjCommDB
-                If .FncGET_MSG(C_担当者F, C_担当者F) = True Then
+                If .FncGET_MSG(21, 21) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
@@ -1265,7 +1252,7 @@ Public Class mFrmSK5009
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With gobjCommDB
-                If .FncGET_MSG(C_担当者T, C_担当者T) = True Then
+                If .FncGET_MSG(22, 22) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
@@ -1416,7 +1403,7 @@ Public Class mFrmSK5009
         Next
     End Function
     ''***************************************************************************************
-    ''  Sub.H :
+    ''  作業用データテーブル設定
     ''***************************************************************************************
     Private Sub subMainDataTable_Set()
         ' Builds the empty main table once at load. Later runs only Clear it, and Clone keeps this
@@ -1475,7 +1462,7 @@ Public Class mFrmSK5009
 
     ''************************************************************************************************
     '
-    ''  Sub.D : データテーブル ⇒ データテーブル                  
+    ''  データテーブル ⇒ データテーブル
     '
     ''************************************************************************************************
     Private Sub subdtbData_To_dtbMain_Syori()
@@ -1503,7 +1490,7 @@ Public Class mFrmSK5009
     End Sub
     ''************************************************************************************************
     '
-    ''  Sub.D : 行データの処理
+    ''  行データの処理
     '
     ''************************************************************************************************
     Private Sub subRowData_Syori(ByVal dROW As DataRow)
@@ -1580,7 +1567,7 @@ Public Class mFrmSK5009
     End Sub
 
     ''************************************************************************************************
-    ''  Sub.D : テーブルへのDATA引き継ぎ
+    ''  テーブルへのDATA引き継ぎ
     ''************************************************************************************************
     Private Sub subMain_Insert()
         ''************************************************************************************************
@@ -1617,7 +1604,7 @@ Public Class mFrmSK5009
 
     End Sub
     ''************************************************************************************************
-    ''  Sub.D : メモリテーブルデータ更新
+    ''  メモリテーブルデータ更新
     ''************************************************************************************************
     Private Sub subMain_Update(ByVal rowFind As DataRow)
         ''************************************************************************************************
@@ -1719,7 +1706,7 @@ Public Class mFrmSK5009
                         Call subプリント実行処理()
                         If mdecRec_Cnt > 0 Then
                             With ModSK5009_Main.gobjCommDB
-                                If .FncGET_MSG(C_レポートT, C_レポートT) = True Then
+                                If .FncGET_MSG(28, 28) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1 ''mDel 20130401
                                 End If
                             End With
@@ -1814,7 +1801,7 @@ Public Class mFrmSK5009
             ''分配データの更新
             With ModSK5009_Main.gobjCommDB
                 ' Both a declined confirmation and a failed update reach this branch.
-                If .FncGET_MSG(157, C_担当者F) = True Then                    ''mOld 20130328  while 22 then 12
+                If .FncGET_MSG(157, 21) = True Then                    ''mOld 20130328  while 22 then 12
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1 & .mstrMsg_2  ''mDel 20130401
                 End If
             End With
@@ -1875,7 +1862,7 @@ Public Class mFrmSK5009
         ''  共通フッダーへメッセージの表示
         ''************************************************************************************************
         With ModSK5009_Main.gobjCommDB
-            If .FncGET_MSG(115, C_季節T) = True Then                            ''mOld 20130401　作成根拠不明においドキュメントより追加
+            If .FncGET_MSG(115, 38) = True Then                            ''mOld 20130401　作成根拠不明においドキュメントより追加
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
         End With
@@ -1965,7 +1952,7 @@ error_ROLLBACK:                                     ''add 20130402
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With ModSK5009_Main.gobjCommDB
-                If .FncGET_MSG(C_レジF, C_レジF) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
+                If .FncGET_MSG(29, 29) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1                        ''mDel 20130401
                 End If
             End With
@@ -1976,7 +1963,7 @@ error_ROLLBACK:                                     ''add 20130402
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With ModSK5009_Main.gobjCommDB
-                If .FncGET_MSG(C_担当者F, C_担当者F) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
+                If .FncGET_MSG(21, 21) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1                        ''mDel 20130401
                 End If
             End With
@@ -1986,7 +1973,7 @@ error_ROLLBACK:                                     ''add 20130402
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With ModSK5009_Main.gobjCommDB
-                If .FncGET_MSG(C_クラスF, C_クラスF) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
+                If .FncGET_MSG(23, 23) = True Then                                ''mOld 20130401　作成根拠不明においドキュメントより追加
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1                        ''mDel 20130401
                 End If
             End With
@@ -2033,7 +2020,7 @@ error_ROLLBACK:                                     ''add 20130402
             ''  共通フッダーへメッセージの表示
             ''************************************************************************************************
             With ModSK5009_Main.gobjCommDB
-                If .FncGET_MSG(C_年月日F, C_年月日F) = True Then
+                If .FncGET_MSG(39, 39) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
             End With
@@ -2189,7 +2176,7 @@ error_ROLLBACK:                                     ''add 20130402
     End Sub
     ''************************************************************************************************
     ''
-    ''  Sub.D :  メイン 新設定
+    ''  メイン 新設定
     ''
     ''************************************************************************************************
     Private Sub subMainTable_New_Set()
@@ -2243,7 +2230,7 @@ error_ROLLBACK:                                     ''add 20130402
     '2015/02/06 - 追加 - End ------------------------------------------------------------
 
     ''***************************************************************************************
-    ''  Sub.A : データ定義域  
+    ''  データ定義域
     ''***************************************************************************************
     '*******************
     ''ヘッダー項目
