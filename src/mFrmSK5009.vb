@@ -158,7 +158,6 @@ Public Class mFrmSK5009
         ''  引数    : None
         ''  戻り値  : True / False
         ''*************************************************************
-        Dim Dr As DialogResult
         ' The staff code is written as five digits, so 42 becomes "00042". These assignments must
         ' come before psb共通終了, which writes the settings XML.
         ModSK5009_Main.gobjCommDB.Xml初期設定.Xml担当者 = Format(ModSK5009_Main.glngIni担当者, "00000")
@@ -580,10 +579,6 @@ Public Class mFrmSK5009
     ''' missing file is replaced by the defaults.
     ''' </summary>
     Private Sub subXml_画面定義_Read()
-        Dim strName As String
-        Dim strValue As String
-        Dim strData As String()
-        Dim i As Integer
         ''*****************************************************************************************
         ''  ファイルリード
         ''*****************************************************************************************
@@ -704,7 +699,6 @@ Public Class mFrmSK5009
     Private Sub subXml_to_項目Data()
 
         Dim strData As String()
-        Dim i As Integer
         ''************************************************************************************************
         ''  ｘｍｌデータ　項目定義域
         ''************************************************************************************************
@@ -1019,7 +1013,6 @@ Public Class mFrmSK5009
         ' DuplicateNameException on a second call, so this method must run only once per table.
         gdtbSname.Clear()                   ''mAdd 20130529
         Dim colKeys(1) As DataColumn
-        Dim WhereStr As String = ""
         ''************************************************************************************************
         ''名称テーブルキーの設定
         ''************************************************************************************************
@@ -1173,7 +1166,6 @@ Public Class mFrmSK5009
     Private Sub subＣＳＶ書出処理()
         ' Asks for a CSV file through the common dialog and writes a title line, a column header
         ' line and one line per main row.
-        Dim strPath As String
         Dim intI As Integer
         ''************************************************************************************************
         ''  共通フッダーへメッセージの表示
@@ -1213,7 +1205,6 @@ Public Class mFrmSK5009
         ''************************************************************************************************
         ''  取得情報の判断処理
         ''************************************************************************************************
-        strPath = gobjCommDB.mstrCSV_Write_File_Name
         intI = gobjCommDB.mintCSV_Write_Status
         ' Status 0 means a file was chosen, 1 means a folder error and 2 means cancel. Anything
         ' else is reported as a general error.
@@ -1278,11 +1269,9 @@ Public Class mFrmSK5009
     ''' </summary>
     Private Function fncCSV_Write_Head() As Boolean
         Dim strTitle As String
-        Dim intI As Integer
         ''************************************************************************************************
         ''  項目の設定
         ''************************************************************************************************
-        strTitle = ""
         strTitle = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gstrPGMID & ")" & vbCrLf
 
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strTitle) = True Then
@@ -1303,7 +1292,6 @@ Public Class mFrmSK5009
     End Function
     Private Function fncCSV_Write_Title() As Boolean
         Dim strTitle As String
-        Dim intI As Integer
         ''************************************************************************************************
         ''  項目の設定
         ''************************************************************************************************
@@ -1328,13 +1316,12 @@ Public Class mFrmSK5009
     ''' returns False.
     ''' </summary>
     Private Function fncCSV_Write_Item() As Boolean
-        Dim i, intI As Integer
+        Dim i As Integer
         Dim dROW As DataRow
 
         ''************************************************************************************************
         ''  テーブル指定
         ''************************************************************************************************
-        intI = gdtbMain.Columns.Count
         i = 0
         ' The progress bar maximum is the row count, and it advances one step per written line.
         gFrmプリント範囲.CntFP.mcntFPintPbar(0) = gdtbMain.Rows.Count
@@ -1409,7 +1396,6 @@ Public Class mFrmSK5009
         ' Builds the empty main table once at load. Later runs only Clear it, and Clone keeps this
         ' schema when the table is replaced. Calling this method again would throw on duplicate
         ' columns.
-        Dim i As Integer
         Dim colKeys(6) As DataColumn
         ''************************************************************************************************
         ''  作業用データテーブル初期化
@@ -1467,13 +1453,10 @@ Public Class mFrmSK5009
     ''************************************************************************************************
     Private Sub subdtbData_To_dtbMain_Syori()
         ' Feeds each fetched row into the main table, summing quantities per key.
-        Dim drROW As DataRow
-        Dim intI, intII As Integer
-        Dim idrROW As DataRow
+        Dim intI As Integer
         ''************************************************************************************************
         ''  ループ処理
         ''************************************************************************************************
-        intII = gdtbWork.Rows.Count
         ' Rows are folded in gdtbWork order. For each key, the first source row decides which
         ' values subMain_Insert stores.
         For intI = 0 To gdtbWork.Rows.Count - 1
@@ -1722,9 +1705,7 @@ Public Class mFrmSK5009
                                 Call sub更新処理()
                             End If
                         Else
-                            With ModSK5009_Main.gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            .CntFP.mcntFPstrMsg = ""
                             .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
@@ -1741,14 +1722,12 @@ Public Class mFrmSK5009
                     End If
             End Select
         End With
-        e = 0
     End Sub
 
     ''' <summary>
     ''' Returns False and shows message 17 when the output must not run.
     ''' </summary>
     Private Function fnc実行条件チェック() As Boolean
-        Dim bool条件 As Boolean = True
 
         With gFrmプリント範囲
             ' An input error flagged on the dialog blocks every output.
@@ -1762,8 +1741,7 @@ Public Class mFrmSK5009
                     End If
                 End With
                 .CntFP.cntsubFP_Disp(5)
-                bool条件 = False
-                Return bool条件
+                Return False
             ' At least one of the four allocation types must be checked. Store and date selection
             ' are not checked here.
             ElseIf .chk1_1.Checked = False And .chk1_2.Checked = False And .chk1_3.Checked = False And .chk1_4.Checked = False Then
@@ -1776,11 +1754,10 @@ Public Class mFrmSK5009
                     End If
                 End With
                 .CntFP.cntsubFP_Disp(5)
-                bool条件 = False
-                Return bool条件
+                Return False
             End If
         End With
-        Return bool条件
+        Return True
     End Function
     ''' <summary>
     ''' Runs after any output. Success and failure are both reported only in the footer, and nothing
@@ -1816,29 +1793,18 @@ Public Class mFrmSK5009
     Private Function fnc分配更新処理() As Boolean
         ' Asks for confirmation, then marks every fetched source row of gdtbWork as printed through
         ' clsBUNPAI. When gdtbWork has no rows, the loop does nothing and the result stays True.
-        Dim dblRet As Integer               ''ＣＳＶ処理　戻り値
         Dim intII As Integer
-        Dim i As Integer
-        Dim j As Integer                    ''add 20150322
         Dim dROW As DataRow
 
         ''**********************************************************
         ''変数の定義
         ''**********************************************************
         Dim msgRet As DialogResult         ''//メッセージの戻り値
-        Dim intDataType As Integer              ''(1-5:明細分）
         ''-----------------------------------------------------------
         ''追加20150316
         Dim strMsg As String = ""   ''メッセージ
-        Dim strMsgCap As String = ""    ''メッセージキャプション
         ''追加20150316ここまで
         ''-----------------------------------------------------------
-
-
-        i = 0
-        j = 0
-        intDataType = 0
-
 
         Dim objBUNPAI As New clsBUNPAI.mclsBUNPAI   ''インスタンス生成   Add 20130209
 
@@ -1924,7 +1890,6 @@ error_ROLLBACK:                                     ''add 20130402
     ''' status.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strPath As String
         Dim intI As Integer
         ''************************************************************************************************
         ''  タイトルと初期パス　ファイル名の設定 
@@ -1943,7 +1908,6 @@ error_ROLLBACK:                                     ''add 20130402
         ''************************************************************************************************
         ''  取得情報の判断処理
         ''************************************************************************************************
-        strPath = ModSK5009_Main.gobjCommDB.mstrCSV_Write_File_Name
         intI = ModSK5009_Main.gobjCommDB.mintCSV_Write_Status
         ' Status codes are the same as for CSV: 0 chosen, 1 folder error, 2 cancel, anything else
         ' is an error.
@@ -2001,7 +1965,6 @@ error_ROLLBACK:                                     ''add 20130402
     ''' </summary>
     Private Sub subプリント実行処理()
         Dim strSortCol As String = "BFLAG , TENPO , MAKER , HINBAN , BUMON , JAN "
-        Dim bool As Boolean
         Dim i, j As Integer
         Dim dtSort As DataTable
         Dim dv As DataView
@@ -2089,9 +2052,7 @@ error_ROLLBACK:                                     ''add 20130402
                 End If
 
                 ' A failed fetch is treated the same as an empty result.
-                bool = .FncSK5009_分配_To_DataTable(gdtbWork)
-
-                If bool = True Then
+                If .FncSK5009_分配_To_DataTable(gdtbWork) = True Then
                     Call subdtbData_To_dtbMain_Syori()
                     ' The count is taken again once subﾃﾞｰﾀ抽出処理 has dropped the zero lines.
                     mdecRec_Cnt = gdtbMain.Rows.Count
