@@ -37,7 +37,7 @@ Public Module ModSK5009_Main
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String = ""
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String = ""
     Public gstrIniCSV_READ_PATH As String = ""
     Public gstrIniCSV_READ_PATHLast As String = ""
@@ -107,7 +107,7 @@ Public Module ModSK5009_Main
     Public gudt帳票ヘッダー項目Data(4) As udt帳票ヘッダー項目Data
 
     Public Structure udtCommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
     Public Structure udt項目Data

@@ -25,11 +25,6 @@ Public Class RptSK5009_Out
     Private Const C_商品 As Integer = 9
     Private Const C_得意先 As Integer = 10
     Private Const C_担当者 As Integer = 11
-    ''' <summary>
-    ''' 91 lies outside the 1 to 20 range walked by Sub検索条件格納; in this file it serves only as
-    ''' the control index for Line5.
-    ''' </summary>
-    Private Const C_担当者変更 As Integer = 91
     Private Const C_クラス As Integer = 12
     Private Const C_委託 As Integer = 13
     Private Const C_レポート As Integer = 14
@@ -40,12 +35,12 @@ Public Class RptSK5009_Out
     Private Const C_季節 As Integer = 19
     Private Const C_年月日 As Integer = 20
     ''' <summary>
-    ''' mintDitailMax is read from gdtbMain.Rows.Count when the instance is created, not when
+    ''' mintDetailMax is read from gdtbMain.Rows.Count when the instance is created, not when
     ''' the report runs. gdtbMain must therefore hold every row before New is called. Rows added
     ''' after construction are never fetched, and a gdtbMain that is Nothing at that point makes
     ''' the constructor throw.
     ''' </summary>
-    Private mintI As Integer = 0, i As Integer = 1, mintGyo As Integer, mintDataMax As Integer, mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintI As Integer = 0, i As Integer = 1, mintGyo As Integer, mintDataMax As Integer, mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer, mintPage As Integer, mbln1LinePrint As Boolean
     Private mRow_Main As DataRow
 
@@ -204,8 +199,7 @@ Public Class RptSK5009_Out
     ''' Every control is taken from its section by position, so the order of controls inside the
     ''' rpx layout is part of this code. Inserting, deleting or reordering a control in the
     ''' designer shifts every later index. If a position then holds a different control type,
-    ''' CType throws InvalidCastException. The C_ constants used as indices here only supply
-    ''' their numbers (10 to 20, and 91).
+    ''' CType throws InvalidCastException.
     ''' </summary>
     Public Sub InitializeReport()
         ' The layout is loaded from the embedded resource named by namespace and file, so a
@@ -233,17 +227,17 @@ Public Class RptSK5009_Out
         Me.lblH5 = CType(Me.GrpHead.Controls(7), DataDynamics.ActiveReports.Label)
         Me.lblH6 = CType(Me.GrpHead.Controls(8), DataDynamics.ActiveReports.Label)
         Me.lblH7 = CType(Me.GrpHead.Controls(9), DataDynamics.ActiveReports.Label)
-        Me.lblH8 = CType(Me.GrpHead.Controls(C_得意先), DataDynamics.ActiveReports.Label)
-        Me.lblH9 = CType(Me.GrpHead.Controls(C_担当者), DataDynamics.ActiveReports.Label)
-        Me.lblH10 = CType(Me.GrpHead.Controls(C_クラス), DataDynamics.ActiveReports.Label)
-        Me.lblH11 = CType(Me.GrpHead.Controls(C_委託), DataDynamics.ActiveReports.Label)
-        Me.lblH12 = CType(Me.GrpHead.Controls(C_レポート), DataDynamics.ActiveReports.Label)
-        Me.lblH13 = CType(Me.GrpHead.Controls(C_レジ), DataDynamics.ActiveReports.Label)
-        Me.lblH14 = CType(Me.GrpHead.Controls(C_品番), DataDynamics.ActiveReports.Label)
-        Me.lblH3 = CType(Me.GrpHead.Controls(C_カラー), DataDynamics.ActiveReports.Label)
-        Me.lblH2 = CType(Me.GrpHead.Controls(C_サイズ), DataDynamics.ActiveReports.Label)
-        Me.lblH1 = CType(Me.GrpHead.Controls(C_季節), DataDynamics.ActiveReports.Label)
-        Me.txtHead = CType(Me.GrpHead.Controls(C_年月日), DataDynamics.ActiveReports.TextBox)
+        Me.lblH8 = CType(Me.GrpHead.Controls(10), DataDynamics.ActiveReports.Label)
+        Me.lblH9 = CType(Me.GrpHead.Controls(11), DataDynamics.ActiveReports.Label)
+        Me.lblH10 = CType(Me.GrpHead.Controls(12), DataDynamics.ActiveReports.Label)
+        Me.lblH11 = CType(Me.GrpHead.Controls(13), DataDynamics.ActiveReports.Label)
+        Me.lblH12 = CType(Me.GrpHead.Controls(14), DataDynamics.ActiveReports.Label)
+        Me.lblH13 = CType(Me.GrpHead.Controls(15), DataDynamics.ActiveReports.Label)
+        Me.lblH14 = CType(Me.GrpHead.Controls(16), DataDynamics.ActiveReports.Label)
+        Me.lblH3 = CType(Me.GrpHead.Controls(17), DataDynamics.ActiveReports.Label)
+        Me.lblH2 = CType(Me.GrpHead.Controls(18), DataDynamics.ActiveReports.Label)
+        Me.lblH1 = CType(Me.GrpHead.Controls(19), DataDynamics.ActiveReports.Label)
+        Me.txtHead = CType(Me.GrpHead.Controls(20), DataDynamics.ActiveReports.TextBox)
         Me.lblDATE = CType(Me.GrpHead.Controls(21), DataDynamics.ActiveReports.Label)
         Me.Label1 = CType(Me.GrpHead.Controls(22), DataDynamics.ActiveReports.Label)
         Me.Label3 = CType(Me.GrpHead.Controls(23), DataDynamics.ActiveReports.Label)
@@ -314,7 +308,7 @@ Public Class RptSK5009_Out
         Me.lbl11 = CType(Me.GrpHead.Controls(88), DataDynamics.ActiveReports.Label)
         Me.Line = CType(Me.GrpHead.Controls(89), DataDynamics.ActiveReports.Line)
         Me.Line3 = CType(Me.GrpHead.Controls(90), DataDynamics.ActiveReports.Line)
-        Me.Line5 = CType(Me.GrpHead.Controls(C_担当者変更), DataDynamics.ActiveReports.Line)
+        Me.Line5 = CType(Me.GrpHead.Controls(91), DataDynamics.ActiveReports.Line)
         Me.Line6 = CType(Me.GrpHead.Controls(92), DataDynamics.ActiveReports.Line)
         Me.Line7 = CType(Me.GrpHead.Controls(93), DataDynamics.ActiveReports.Line)
         Me.Line8 = CType(Me.GrpHead.Controls(94), DataDynamics.ActiveReports.Line)
@@ -334,16 +328,16 @@ Public Class RptSK5009_Out
         Me.txtKOSU = CType(Me.Detail.Controls(7), DataDynamics.ActiveReports.TextBox)
         Me.txtOUTTENPO_NM = CType(Me.Detail.Controls(8), DataDynamics.ActiveReports.TextBox)
         Me.Line12 = CType(Me.Detail.Controls(9), DataDynamics.ActiveReports.Line)
-        Me.Line13 = CType(Me.Detail.Controls(C_得意先), DataDynamics.ActiveReports.Line)
-        Me.Line14 = CType(Me.Detail.Controls(C_担当者), DataDynamics.ActiveReports.Line)
-        Me.Line15 = CType(Me.Detail.Controls(C_クラス), DataDynamics.ActiveReports.Line)
-        Me.Line16 = CType(Me.Detail.Controls(C_委託), DataDynamics.ActiveReports.Line)
-        Me.Line17 = CType(Me.Detail.Controls(C_レポート), DataDynamics.ActiveReports.Line)
-        Me.Line18 = CType(Me.Detail.Controls(C_レジ), DataDynamics.ActiveReports.Line)
-        Me.Line19 = CType(Me.Detail.Controls(C_品番), DataDynamics.ActiveReports.Line)
-        Me.Line20 = CType(Me.Detail.Controls(C_カラー), DataDynamics.ActiveReports.Line)
-        Me.Line21 = CType(Me.Detail.Controls(C_サイズ), DataDynamics.ActiveReports.Line)
-        Me.Line23 = CType(Me.Detail.Controls(C_季節), DataDynamics.ActiveReports.Line)
+        Me.Line13 = CType(Me.Detail.Controls(10), DataDynamics.ActiveReports.Line)
+        Me.Line14 = CType(Me.Detail.Controls(11), DataDynamics.ActiveReports.Line)
+        Me.Line15 = CType(Me.Detail.Controls(12), DataDynamics.ActiveReports.Line)
+        Me.Line16 = CType(Me.Detail.Controls(13), DataDynamics.ActiveReports.Line)
+        Me.Line17 = CType(Me.Detail.Controls(14), DataDynamics.ActiveReports.Line)
+        Me.Line18 = CType(Me.Detail.Controls(15), DataDynamics.ActiveReports.Line)
+        Me.Line19 = CType(Me.Detail.Controls(16), DataDynamics.ActiveReports.Line)
+        Me.Line20 = CType(Me.Detail.Controls(17), DataDynamics.ActiveReports.Line)
+        Me.Line21 = CType(Me.Detail.Controls(18), DataDynamics.ActiveReports.Line)
+        Me.Line23 = CType(Me.Detail.Controls(19), DataDynamics.ActiveReports.Line)
         ' Group footer and report footer controls are also taken by position and follow the
         ' same rule as the header.
         Me.txtTENPO_KOSU = CType(Me.GrpFTENPO.Controls(0), DataDynamics.ActiveReports.TextBox)
@@ -361,7 +355,7 @@ Public Class RptSK5009_Out
         Me.txtTOTAL_D_KINGAKU = CType(Me.ReportFooter.Controls(7), DataDynamics.ActiveReports.TextBox)
         Me.txtTOTAL_D_KOSU = CType(Me.ReportFooter.Controls(8), DataDynamics.ActiveReports.TextBox)
         Me.Label7 = CType(Me.ReportFooter.Controls(9), DataDynamics.ActiveReports.Label)
-        Me.Line4 = CType(Me.ReportFooter.Controls(C_得意先), DataDynamics.ActiveReports.Line)
+        Me.Line4 = CType(Me.ReportFooter.Controls(10), DataDynamics.ActiveReports.Line)
     End Sub
 #End Region
 
@@ -428,7 +422,7 @@ Public Class RptSK5009_Out
 
         ' Element 0 of the progress array takes the total row count; FetchData writes the rows
         ' done into element 1.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax             '表示内容初期化
+        gcntFP.mcntFPintPbar(0) = mintDetailMax             '表示内容初期化
 
     End Sub
 
@@ -436,16 +430,12 @@ Public Class RptSK5009_Out
     ''' Called once per detail row. Copies gdtbMain row mintI into the unbound fields, and sets
     ''' EOF once the rows run out.
     ''' </summary>
-    Private Sub RptSK5009_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-
-        Dim intSyori2 As Integer = gdtbMain.Columns.Count
-        Dim aObj_Old(1), aObj(1) As Object
-        Dim intWk As Integer = 0
+    Private Sub RptSK5009_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' mintI is the index of the next row to read. Once it passes the last row the report
-        ' ends. With an empty gdtbMain (mintDitailMax 0), the first fetch already ends the
+        ' ends. With an empty gdtbMain (mintDetailMax 0), the first fetch already ends the
         ' report and no detail line prints.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -539,10 +529,7 @@ Public Class RptSK5009_Out
                             "(品番：" + (txtHINBAN.Text) + ")\" & _
                             "(ｱｲﾃﾑ：" + (txtBUMON_NM.Text) + ")\" & _
                             "(ﾃﾞｨﾃｨｰﾙ：" + (txtJAN_NM.Text) + ")")
-        ' du is never assigned, so it holds the default Color value, Color.Empty, and each
-        ' detail line gets that as its background.
-        Dim du As Drawing.Color
-        Me.Detail.BackColor = du
+        Me.Detail.BackColor = Color.Empty
 
     End Sub
 
@@ -598,9 +585,9 @@ Public Class RptSK5009_Out
         ' Collects one row per active search range, sorts the rows by their vertical position
         ' POSY, and places them in the ten header slots. It then shows the radio-button
         ' choices.
-        Dim dtbTilet As New DataTable
-        Dim dtbWKTilet As DataTable
-        Dim mintMaxRow As Integer
+        Dim dtbTitle As New DataTable
+        Dim dtbWKTitle As DataTable
+        Dim intMaxRow As Integer
         Dim intRbnCnt As Integer
         Dim strSortKey As String
         Dim drvBLOCK As DataRowView
@@ -609,39 +596,39 @@ Public Class RptSK5009_Out
         '-----------------------------------------------------------------------
         strSortKey = " POSY "
 
-        Call subdtbTilet_New_Set(dtbTilet)
+        Call subdtbTitle_New_Set(dtbTitle)
 
         ' Starts at -1 so that after Sub検索条件格納 it holds the index of the last row added, not
         ' the count. Three rows leave it at 2; no rows leave it at -1.
-        mintMaxRow = -1
-        Call Sub検索条件格納(dtbTilet, mintMaxRow)
+        intMaxRow = -1
+        Call Sub検索条件格納(dtbTitle, intMaxRow)
 
         '-----------------------------------------------------------------------
         '   検索条件データー並び換え処理　STRAT
         '-----------------------------------------------------------------------
-        With dtbTilet.DefaultView
+        With dtbTitle.DefaultView
             ' Clone copies only the columns, not the rows. The loop imports rows in the sorted
-            ' view order, so dtbWKTilet holds them physically ordered by POSY. Sub検索条件設定 reads
+            ' view order, so dtbWKTitle holds them physically ordered by POSY. Sub検索条件設定 reads
             ' rows by index, which is what makes the header slots follow POSY instead of the
             ' order in which the items were checked.
-            dtbWKTilet = dtbTilet.Clone
+            dtbWKTitle = dtbTitle.Clone
 
             .Sort = strSortKey
-            For Each drvBLOCK In dtbTilet.DefaultView
-                dtbWKTilet.ImportRow(drvBLOCK.Row)
+            For Each drvBLOCK In dtbTitle.DefaultView
+                dtbWKTitle.ImportRow(drvBLOCK.Row)
             Next drvBLOCK
 
             ' ImportRow copied the values, so clearing the source table does not empty the
             ' sorted copy that replaces it.
-            dtbTilet.Clear()
-            dtbTilet = dtbWKTilet
+            dtbTitle.Clear()
+            dtbTitle = dtbWKTitle
         End With
         '-----------------------------------------------------------------------
         '   検索条件データー並び換え処理　END
         '-----------------------------------------------------------------------
-        Call Sub検索条件設定(dtbTilet, mintMaxRow)
+        Call Sub検索条件設定(dtbTitle, intMaxRow)
 
-        dtbTilet = Nothing
+        dtbTitle = Nothing
 
         'ラジオボタン
         For intRbnCnt = 1 To 2
@@ -690,14 +677,14 @@ Public Class RptSK5009_Out
         Next intRbnCnt
     End Sub
     '------------------------------------------------------------------------------------------------------------------------------------
-    ' メソッド名     : subdtbTilet_New_Set
-    ' 機能           : Titoleのｶﾗﾑを設定
+    ' メソッド名     : subdtbTitle_New_Set
+    ' 機能           : Titleのｶﾗﾑを設定
     ' 返り値         : なし 
     ' 機能説明       :
     '        
     ' 備考           :
     '------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         '   変数初期化()
         dtbtitle.Clear()
@@ -724,7 +711,7 @@ Public Class RptSK5009_Out
     End Sub
     '------------------------------------------------------------------------------------------------------------------------------------
     ' メソッド名     : Sub検索条件格納
-    ' 機能           : Titoleのデーターを格納
+    ' 機能           : Titleのデーターを格納
     ' 返り値         : なし 
     ' 機能説明       :
     '         
@@ -750,7 +737,7 @@ Public Class RptSK5009_Out
                             dtbTitle.Rows.Add(drowFor)
                         End If
                         '自由選択
-                        If .gudt項目Data(C_店舗).mintFlag = C_得意先 Or .gudt項目Data(C_店舗).mintFlag = C_得意先 Then
+                        If .gudt項目Data(C_店舗).mintFlag = 10 Or .gudt項目Data(C_店舗).mintFlag = 10 Then
                             intJ = intJ + 1
                             drowFor = dtbTitle.NewRow                                                           '追加処理(A) 実行
                             drowFor("POSY") = (.gudt項目Data(C_店舗).mintPosY)
@@ -820,7 +807,7 @@ Public Class RptSK5009_Out
                             drowFor("TOFLAG") = .gudt項目Data(C_部門).mintToTxtFlag
                             dtbTitle.Rows.Add(drowFor)
                         End If
-                        If .gudt項目Data(C_部門).mintFlag = C_得意先 Or .gudt項目Data(C_部門).mintFlag = C_得意先 Then
+                        If .gudt項目Data(C_部門).mintFlag = 10 Or .gudt項目Data(C_部門).mintFlag = 10 Then
                             intJ = intJ + 1
                             drowFor = dtbTitle.NewRow                                                           '追加処理(A) 実行
                             drowFor("POSY") = (.gudt項目Data(C_部門).mintPosY)
@@ -841,7 +828,7 @@ Public Class RptSK5009_Out
                             drowFor("TOFLAG") = .gudt項目Data(C_仕入先).mintToTxtFlag
                             dtbTitle.Rows.Add(drowFor)
                         End If
-                        If .gudt項目Data(C_仕入先).mintFlag = C_得意先 Or .gudt項目Data(C_仕入先).mintFlag = C_得意先 Then
+                        If .gudt項目Data(C_仕入先).mintFlag = 10 Or .gudt項目Data(C_仕入先).mintFlag = 10 Then
                             intJ = intJ + 1
                             drowFor = dtbTitle.NewRow                                                           '追加処理(A) 実行
                             drowFor("POSY") = (.gudt項目Data(C_仕入先).mintPosY)
@@ -862,7 +849,7 @@ Public Class RptSK5009_Out
                             drowFor("TOFLAG") = .gudt項目Data(C_メーカー).mintToTxtFlag
                             dtbTitle.Rows.Add(drowFor)
                         End If
-                        If .gudt項目Data(C_メーカー).mintFlag = C_得意先 Or .gudt項目Data(C_メーカー).mintFlag = C_得意先 Then
+                        If .gudt項目Data(C_メーカー).mintFlag = 10 Or .gudt項目Data(C_メーカー).mintFlag = 10 Then
                             intJ = intJ + 1
                             drowFor = dtbTitle.NewRow                                                           '追加処理(A) 実行
                             drowFor("POSY") = (.gudt項目Data(C_メーカー).mintPosY)
@@ -996,7 +983,7 @@ Public Class RptSK5009_Out
                             dtbTitle.Rows.Add(drowFor)
                         End If
                         '自由選択
-                        If .gudt項目Data(C_季節).mintFlag = C_得意先 Or .gudt項目Data(C_季節).mintFlag = C_得意先 Then
+                        If .gudt項目Data(C_季節).mintFlag = 10 Or .gudt項目Data(C_季節).mintFlag = 10 Then
                             intJ = intJ + 1
                             drowFor = dtbTitle.NewRow                                                           '追加処理(A) 実行
                             drowFor("POSY") = (.gudt項目Data(C_季節).mintPosY)
@@ -1036,8 +1023,7 @@ Public Class RptSK5009_Out
         ' Case, so they are not shown.
         Dim drowFor As DataRow
         Dim dic As Integer
-        Dim intMaxcnt As Integer = 0
-        For dic = intMaxcnt To intmax
+        For dic = 0 To intmax
 
             drowFor = dtbTitle.Rows(dic)
             Select Case dic

@@ -289,7 +289,7 @@ Public Class mFrmSK5009
         ModSK5009_Main.gintIni端末 = ModSK5009_Main.gobjCommDB.Xml初期設定.Xml端末
         ModSK5009_Main.gstrIni端末名称 = ModSK5009_Main.gobjCommDB.Xml初期設定.Xml端末名称
         ModSK5009_Main.glngIni担当者 = ModSK5009_Main.gobjCommDB.Xml初期設定.Xml担当者
-        ModSK5009_Main.gintInt複数起動 = ModSK5009_Main.gobjCommDB.Xml初期設定.Xml複数起動
+        ModSK5009_Main.gintIni複数起動 = ModSK5009_Main.gobjCommDB.Xml初期設定.Xml複数起動
         ModSK5009_Main.gstrIniオラクル = ModSK5009_Main.gobjCommDB.Xml初期設定.Xmlオラクル
 
         ModSK5009_Main.gstrIniCSV_READ_PATH = ModSK5009_Main.gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -532,22 +532,22 @@ Public Class mFrmSK5009
                 Case 1
                     ' VB string comparison treats "" as equal to Nothing, so an empty first
                     ' argument also falls through to 期間指定.
-                    If gudtCommandData(1).mstrConnand = Nothing Then
+                    If gudtCommandData(1).mstrCommand = Nothing Then
                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True                                      ''期間指定
                     Else
-                        If Not IsNumeric(gudtCommandData(1).mstrConnand) Then
+                        If Not IsNumeric(gudtCommandData(1).mstrCommand) Then
                             .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True                                      ''期間指定
                         Else
                             ' IsNumeric accepts values such as "2.5". CInt rounds them to even, so
                             ' 2.5 becomes 2. A value beyond the Integer range throws
                             ' OverflowException.
-                            If CInt(gudtCommandData(1).mstrConnand) = 0 Then
+                            If CInt(gudtCommandData(1).mstrCommand) = 0 Then
                                 .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True                                  ''期間指定
                             Else
 
                                 ' Values 1 to 5 choose 日次 to 年次. 0, 6 and any other number all
                                 ' choose 期間指定.
-                                Select Case (CInt(gudtCommandData(1).mstrConnand))
+                                Select Case (CInt(gudtCommandData(1).mstrCommand))
                                     Case 1
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk = True                                      ''日次
                                     Case 2
@@ -811,15 +811,15 @@ Public Class mFrmSK5009
         For i = 0 To strData.GetUpperBound(0)
             Select Case (i)
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
     End Sub
@@ -1694,7 +1694,7 @@ Public Class mFrmSK5009
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5) ''mAdd 20130401
-                            intI = subPDFFile_Out()
+                            intI = fncPDFFile_Out()
                             ' A cancelled or failed file choice skips both the report and the
                             ' printed-status update.
                             If intI = 0 Then
@@ -1889,7 +1889,7 @@ error_ROLLBACK:                                     ''add 20130402
     ''' Reuses the common CSV save dialog fields to ask for a PDF file name and returns the dialog
     ''' status.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
         Dim intI As Integer
         ''************************************************************************************************
         ''  タイトルと初期パス　ファイル名の設定 
@@ -1955,7 +1955,7 @@ error_ROLLBACK:                                     ''add 20130402
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5) ''mAdd 20130401
         End If
         ' The caller opens the report and marks records as printed only when this value is 0.
-        subPDFFile_Out = intI
+        fncPDFFile_Out = intI
 
     End Function
 
