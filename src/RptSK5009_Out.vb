@@ -10,11 +10,11 @@ Public Class RptSK5009_Out
     Inherits DataDynamics.ActiveReports.ActiveReport
 
     '項目位置定数
-    Private Const C_店舗 As Integer = 1
     ''' <summary>
     ''' C_店舗 through C_年月日 are item numbers into gFrmプリント範囲.gudt項目Data. Sub検索条件格納 loops from 1
     ''' to C_年月日, so a new item needs a number in that range and a matching Case there.
     ''' </summary>
+    Private Const C_店舗 As Integer = 1
     Private Const C_年月 As Integer = 2
     Private Const C_日付 As Integer = 3
     Private Const C_大分 As Integer = 4

@@ -41,11 +41,11 @@ Public Class mFrmSK5009
     ''ｺﾏﾝﾄﾞ格納域
     Dim mstrCommand As String
     ''　Ｆキー定義
-    Const C_F終了 As Integer = 1
     ''' <summary>
     ''' These index the footer key arrays. The label the user sees comes from mcntFPstrL_NAME, so 13
     ''' and 17 display as F1 and F5.
     ''' </summary>
+    Const C_F終了 As Integer = 1
     Const C_F中止 As Integer = 3
     Const C_F印刷 As Integer = 5
     Const C_F即印刷 As Integer = 6
@@ -57,10 +57,10 @@ Public Class mFrmSK5009
     Const C_F設定 As Integer = 17
     ''***************************************
     ''　項目Data①-1　
-    Const C_店舗 As Integer = 1
     ''' <summary>
     ''' These are indexes into gudt項目Data, which starts at 1. Slot 0 holds the title.
     ''' </summary>
+    Const C_店舗 As Integer = 1
     Const C_年月 As Integer = 2
     Const C_日付 As Integer = 3
     Const C_大分 As Integer = 4
@@ -82,11 +82,11 @@ Public Class mFrmSK5009
     Const C_季節 As Integer = 19               ''add 20150319
     Const C_年月日 As Integer = 20             ''add 20130320
     ''　項目Dataチェック-1+1
-    Const C_店舗F As Integer = 1
     ''' <summary>
     ''' For item n, its From field is 2n−1 and its To field is 2n. For example, 店舗 (1) gives 1 and
     ''' 2, and 年月日 (20) gives 39 and 40.
     ''' </summary>
+    Const C_店舗F As Integer = 1
     Const C_年月F As Integer = 3
     Const C_日付F As Integer = 5
     Const C_大分F As Integer = 7
@@ -351,10 +351,10 @@ Public Class mFrmSK5009
             ''************************************************************************************************
             ''  プリント範囲イベントイニシャル
             ''************************************************************************************************
-            AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo         ''プリント範囲用イベント(ShownGo)
             ' Everything happens in the print-range dialog. This form only wires the dialog's
             ' events, fills its header, footer and defaults, shows it modally, and closes itself
             ' when the dialog returns.
+            AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo         ''プリント範囲用イベント(ShownGo)
             AddHandler .Frmプリント範囲_Out, AddressOf gFrmプリント範囲_Out                 ''プリント範囲用イベント(ファンクションキー)
             AddHandler .Frmプリント範囲_TxtIn, AddressOf gFrmプリント範囲_TxtIn             ''プリント範囲用イベント(TxtIn)
             AddHandler .Frmプリント範囲_Lost, AddressOf gFrmプリント範囲_Lost               ''プリント範囲用イベント(Lost)
@@ -479,9 +479,9 @@ Public Class mFrmSK5009
             ''************************************************************************************************
             ''  ファンクションキーの表示設定
             ''************************************************************************************************
-            .Fkey(C_F終了) = True
             ' These assignments override the copied flags. 中止, 担当 and 設定 end up enabled in Fkey
             ' even though the footer marked them off.
+            .Fkey(C_F終了) = True
             .Fkey(C_F中止) = True
             .Fkey(C_F印刷) = True
             .Fkey(C_F即印刷) = True                             ''add 20130306
@@ -493,9 +493,9 @@ Public Class mFrmSK5009
             ''************************************************************************************************
             ''  チェックボックス･ラジオボックスイニシャル設定
             ''************************************************************************************************
-            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm1_Chk = True
             ' By default all four allocation types are checked and the first print-status radio is
             ' selected. subCommand_処理 may then change the period radio.
+            .gudtチェックボックス項目Data(C_チェック1).mblnchkNm1_Chk = True
             .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = True
             .gudtチェックボックス項目Data(C_チェック1).mblnchkNm3_Chk = True
             .gudtチェックボックス項目Data(C_チェック1).mblnchkNm4_Chk = True
@@ -965,9 +965,9 @@ Public Class mFrmSK5009
         ''************************************************************************************************
         ''  ｘｍｌデータ　各項目定義
         ''************************************************************************************************
-        gudt項目Data(i).mstrName = strData(C_基本 + 1)     ''Name
         ' Field 0 is the Dummy column and is never read. Each field n here must line up with
         ' column n of the Xml名称 header line.
+        gudt項目Data(i).mstrName = strData(C_基本 + 1)     ''Name
         gudt項目Data(i).mintFlag = strData(C_基本 + 2)      ''判定時のK_DOWNの値1-30
         gudt項目Data(i).mintKey = strData(C_基本 + 3)      ''判定時のK_DOWNの値1-30
         gudt項目Data(i).mintPosX = strData(C_基本 + 4)     ''LocationX
@@ -1483,9 +1483,9 @@ Public Class mFrmSK5009
         ''************************************************************************************************
         ''  データの取り込み
         ''************************************************************************************************
-        gItemData.intBFLAG = dROW("BFLAG")        ''分配コード
         ' gItemData is module-level state. subMain_Insert reads it after this method returns, so
         ' every field must be filled before the Find below.
+        gItemData.intBFLAG = dROW("BFLAG")        ''分配コード
         gItemData.intTENPO = dROW("TENPO")        ''通常区分
         gItemData.strHinban = dROW("HINBAN")   ''標準品番
         gItemData.lngJan = dROW("JAN")      ''商品コード（ＪＡＮコード）
@@ -1524,9 +1524,9 @@ Public Class mFrmSK5009
         ''****************************
         ''  Findに使う変数作成
         ''****************************
-        strFind(0) = gItemData.intBFLAG
         ' strFind follows the primary key order set in subMainDataTable_Set. Slot 3 is the string
         ' HINBAN, slot 5 is the Long JAN, and the rest are integers.
+        strFind(0) = gItemData.intBFLAG
         strFind(1) = gItemData.intTENPO
         strFind(2) = gItemData.intMaker
         strFind(3) = gItemData.strHinban
@@ -1614,9 +1614,9 @@ Public Class mFrmSK5009
             ''************************************************************************************************
             ''ラジオボタンの状態を見て　ソートするカラムの設定と未出力データの表示を切り替える
             ''************************************************************************************************
-            gintRbnFlag1 = 0
             ' The print-status radio is read before any key is handled, so every output uses the
             ' current selection.
+            gintRbnFlag1 = 0
             If gFrmプリント範囲.rbn1_1.Checked = True Then
                 gintRbnFlag1 = 1
             ElseIf gFrmプリント範囲.rbn1_2.Checked = True Then
@@ -2001,9 +2001,9 @@ error_ROLLBACK:                                     ''add 20130402
             ''************************************************************************************************
             '  更新
             ''************************************************************************************************
-            gdtbMain.Clear()                    ''add 20130328
             ' Both work tables are emptied before each fetch. Without this, a second F5/F6/F7/F8
             ' would add its quantities onto the totals of the previous run.
+            gdtbMain.Clear()                    ''add 20130328
             gdtbWork.Clear()                    ''add 20130328
             mdecRec_Cnt = 0
             .CntFP.mcntFPintPbar(1) = 2
