@@ -2005,7 +2005,6 @@ error_ROLLBACK:                                     ''add 20130402
             ' would add its quantities onto the totals of the previous run.
             gdtbMain.Clear()                    ''add 20130328
             gdtbWork.Clear()                    ''add 20130328
-            mdecRec_Cnt = 0
             .CntFP.mcntFPintPbar(1) = 2
             .CntFP.cntsubFP_Disp(6)
 
@@ -2054,10 +2053,6 @@ error_ROLLBACK:                                     ''add 20130402
                 ' A failed fetch is treated the same as an empty result.
                 If .FncSK5009_分配_To_DataTable(gdtbWork) = True Then
                     Call subdtbData_To_dtbMain_Syori()
-                    ' The count is taken again once subﾃﾞｰﾀ抽出処理 has dropped the zero lines.
-                    mdecRec_Cnt = gdtbMain.Rows.Count
-                Else
-                    mdecRec_Cnt = 0
                 End If
             End With
 
